@@ -82,8 +82,24 @@ Public Class FunctionReg
     End Property
 
 
+    ''' <summary>
+    ''' True when the result is Sucess, under any of its names.
+    ''' </summary>
+    Public ReadOnly Property MyReturnIsSucess() As Boolean
+        Get
+            Return myRet = RETs.Sucess
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Sucesso, Success, Sucess_ErrorOK and ErroInderteminado_ER0 are other names of Sucess.
+    ''' </summary>
     Public Enum RETs
         Sucess = 0
         NotSucess = 1
+        Sucesso = Sucess
+        Success = Sucess
+        Sucess_ErrorOK = Sucess
+        ErroInderteminado_ER0 = Sucess
     End Enum
 End Class

@@ -94,6 +94,43 @@ Public Class IxtatoXML
         End Try
         Return RetVal
     End Function
+    ''' <summary>
+    ''' Sets the attribute on the node, creating it when it is missing.
+    ''' </summary>
+    Public Shared Sub AttribAddToNode(ByVal noXML As XmlNode, ByVal nomeAtributo As String, ByVal valorAtributo As String)
+        Dim atributo As XmlAttribute = noXML.Attributes(nomeAtributo)
+        If atributo Is Nothing Then
+            atributo = noXML.OwnerDocument.CreateAttribute(nomeAtributo)
+            noXML.Attributes.Append(atributo)
+        End If
+        atributo.Value = valorAtributo
+    End Sub
 
+    ''' <summary>
+    ''' Returns an empty string when the node has no such attribute.
+    ''' </summary>
+    Public Shared Function AttribValueGet(ByVal noXML As XmlNode, ByVal nomeAtributo As String) As String
+        Dim atributo As XmlAttribute = noXML.Attributes(nomeAtributo)
+        If atributo Is Nothing Then Return String.Empty
+        Return atributo.Value
+    End Function
+
+    ''' <summary>
+    ''' Appends a child element holding the text.
+    ''' </summary>
+    Public Shared Sub XMLnodeAppendNode(ByVal noXML As XmlNode, ByVal nomeNo As String, ByVal textoNo As String)
+        Dim novoNo As XmlElement = noXML.OwnerDocument.CreateElement(nomeNo)
+        novoNo.InnerText = textoNo
+        noXML.AppendChild(novoNo)
+    End Sub
+
+    ''' <summary>
+    ''' The text of the first child element of that name; an empty string when there is none.
+    ''' </summary>
+    Public Shared Function XMLnodeRetInnerText(ByVal noXML As XmlNode, ByVal nomeNo As String) As String
+        Dim filho As XmlNode = noXML.SelectSingleNode(nomeNo)
+        If filho Is Nothing Then Return String.Empty
+        Return filho.InnerText
+    End Function
 
 End Class

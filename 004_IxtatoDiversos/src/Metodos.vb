@@ -533,6 +533,13 @@ Imports System.Data
         Return MontarData(valorData, SubstituirVazioPorHoje, SubstituirNuloPorHoje, String.Empty)
     End Function
 
+    ''' <summary>
+    ''' An empty date stays empty.
+    ''' </summary>
+    Public Shared Function MontarData(valorData As String) As String
+        Return MontarData(valorData, False, False)
+    End Function
+
     Public Shared Function MontarDataHora(valorDataHora As String, SubstituirDataVazioPorHoje As Boolean,
                                           SubstituirHoraVaziaPorMeianoite As Boolean) As String
         Return MontarDataHora(valorDataHora, SubstituirDataVazioPorHoje, String.Empty, SubstituirHoraVaziaPorMeianoite)

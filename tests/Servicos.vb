@@ -1,0 +1,78 @@
+''' <summary>
+''' Where the tests find the services that tests/run.sh starts on this machine, and how they run a
+''' program as a user runs it.
+''' </summary>
+Public Module Servicos
+
+    Public Function Porta(nome As String, padrao As Integer) As Integer
+        Dim valor As String = Environment.GetEnvironmentVariable(nome)
+        If String.IsNullOrEmpty(valor) Then Return padrao
+        Return CInt(valor)
+    End Function
+
+    Public ReadOnly Property PortaSMTP As Integer
+        Get
+            Return Porta("ENT_SMTP_PORT", 2525)
+        End Get
+    End Property
+
+    Public ReadOnly Property PortaFTP As Integer
+        Get
+            Return Porta("ENT_FTP_PORT", 2121)
+        End Get
+    End Property
+
+    ''' <summary>Maildir where the SMTP server stores what it receives.</summary>
+    Public ReadOnly Property PastaMaildir As String
+        Get
+            Return Environment.GetEnvironmentVariable("ENT_MAILDIR")
+        End Get
+    End Property
+
+    ''' <summary>Root folder that the FTP server serves.</summary>
+    Public ReadOnly Property PastaFTP As String
+        Get
+            Return Environment.GetEnvironmentVariable("ENT_FTP_DIR")
+        End Get
+    End Property
+
+    Public Function NovaPasta() As String
+        Dim p As String = Path.Combine(Path.GetTempPath, "ent_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(p)
+        Return p
+    End Function
+
+    ''' <summary>
+    ''' Runs a program of the build under Mono with its own temp folder; returns what it printed.
+    ''' </summary>
+    Public Function Executar(exe As String, pastaTemp As String, ParamArray args() As String) As String
+        Dim psi As New ProcessStartInfo("mono")
+        psi.Arguments = """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exe) & """"
+        For Each a As String In args
+            psi.Arguments &= " """ & a & """"
+        Next
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        psi.RedirectStandardError = True
+        psi.EnvironmentVariables("TMPDIR") = pastaTemp
+        psi.WorkingDirectory = pastaTemp
+        Using p As Process = Process.Start(psi)
+            Dim saida As String = p.StandardOutput.ReadToEnd() & p.StandardError.ReadToEnd()
+            p.WaitForExit()
+            Return saida
+        End Using
+    End Function
+
+    ''' <summary>Messages the SMTP server stored, newest last.</summary>
+    Public Function MensagensRecebidas() As List(Of String)
+        Dim lst As New List(Of String)
+        Dim novas As String = Path.Combine(PastaMaildir, "new")
+        If Directory.Exists(novas) Then
+            For Each f As String In Directory.GetFiles(novas).OrderBy(Function(x) File.GetLastWriteTimeUtc(x))
+                lst.Add(File.ReadAllText(f))
+            Next
+        End If
+        Return lst
+    End Function
+
+End Module
