@@ -10,6 +10,7 @@ dotnet build Enterprise.sln -nologo -v q -clp:ErrorsOnly
 trabalho=$(mktemp -d)
 export ENT_SMTP_PORT=${ENT_SMTP_PORT:-2525}
 export ENT_FTP_PORT=${ENT_FTP_PORT:-2121}
+export ENT_CEP_PORT=${ENT_CEP_PORT:-8089}
 export ENT_MAILDIR="$trabalho/maildir"
 export ENT_FTP_DIR="$trabalho/ftp"
 export ENT_FTP_USER=madeback ENT_FTP_PASS=segredo
@@ -23,11 +24,16 @@ trap parar EXIT
 pids+=($!)
 /usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p "$ENT_FTP_PORT" -u "$ENT_FTP_USER" -P "$ENT_FTP_PASS" -d "$ENT_FTP_DIR" -w >"$trabalho/ftp.log" 2>&1 &
 pids+=($!)
-for porta in "$ENT_SMTP_PORT" "$ENT_FTP_PORT"; do
+/usr/bin/python3 stubs/cep/servidor_cep.py "$ENT_CEP_PORT" &
+pids+=($!)
+for porta in "$ENT_SMTP_PORT" "$ENT_FTP_PORT" "$ENT_CEP_PORT"; do
   for _ in $(seq 50); do (echo >"/dev/tcp/127.0.0.1/$porta") 2>/dev/null && break; sleep 0.2; done
 done
 
-export MONO_IOMAP=all
+# The programs are Brazilian: dates and numbers in pt-BR. The CEP look-up reaches its stand-in
+# through the proxy setting that Mono's WebRequest honours.
+export MONO_IOMAP=all LANG=pt_BR.UTF-8
+export http_proxy="http://127.0.0.1:$ENT_CEP_PORT" no_proxy="127.0.0.1,localhost"
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48"
 set +e
 mono "$runner/xunit.console.exe" tests/bin/Debug/Enterprise.Tests.dll -parallel none -noshadow -xml "$trabalho/resultado.xml" "$@"
