@@ -63,7 +63,7 @@ Public Module Servicos
         End Using
     End Function
 
-    ''' <summary>Messages the SMTP server stored, newest last.</summary>
+XX, newest last.</summary>
     Public Function MensagensRecebidas() As List(Of String)
         Dim lst As New List(Of String)
         Dim novas As String = Path.Combine(PastaMaildir, "new")
@@ -73,6 +73,22 @@ Public Module Servicos
             Next
         End If
         Return lst
+    End Function
+
+    ''' <summary>
+    ''' Makes an ERP database file for the Jet stand-in: the schema of stubs/Jet, then the given SQL.
+    ''' </summary>
+    Public Function CriarBancoERP(arquivo As String, ParamArray sql() As String) As String
+        Dim raiz As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", ".."))
+        Using cnn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & arquivo)
+            cnn.Open()
+            For Each texto As String In {File.ReadAllText(Path.Combine(raiz, "stubs", "Jet", "esquema.sql"))}.Concat(sql)
+                Using cmd As New Mono.Data.Sqlite.SqliteCommand(texto, cnn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+        Return arquivo
     End Function
 
 End Module
