@@ -63,7 +63,7 @@ Public Module Servicos
         End Using
     End Function
 
-XX, newest last.</summary>
+    ''' <summary>Messages the SMTP server stored, newest last.</summary>
     Public Function MensagensRecebidas() As List(Of String)
         Dim lst As New List(Of String)
         Dim novas As String = Path.Combine(PastaMaildir, "new")
