@@ -1,4 +1,5 @@
 Imports MadeCubator
+Imports Ixtato.RdiNFe
 
 ''' <summary>
 ''' The ERP's Access database read through the Jet stand-in (stubs/Jet), by 003's ERP_Auxilair.
@@ -30,6 +31,50 @@ Public Class ERPTests
         Dim ausente As Ixtato.Diversos.FunctionReg = erp.PopularListaITEM(Path.Combine(pasta, "NaoExiste.mdb"))
         Assert.False(ausente.MyReturnIsSucess)
         Assert.Contains("NaoExiste.mdb", ausente.MyComment)
+    End Sub
+
+    Private Function Venda(ParamArray ajustes() As String) As NFeIxtato.EJCmpVnd
+        Dim sql As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "dados", "venda.sql"))
+        Dim banco As String = CriarBancoERP(Path.Combine(pasta, "Gerentao.mdb"), {sql}.Concat(ajustes).ToArray())
+        Return New NFeIxtato("1", "25", banco).Gnt24CmpVnd
+    End Function
+
+    <Fact>
+    Public Sub SetarRegVenda_le_a_venda_inteira_com_itens_unidos_aos_produtos()
+        Dim v As NFeIxtato.EJCmpVnd = Venda()
+        Assert.Equal("Sucesso", v.SetarRegVenda())
+        Assert.Equal("00000002", v(NFeIxtato.EJCmpVnd.NmCln_CmpVnd.Sacado))
+        Assert.Equal("MADEIREIRA MODELO LTDA", v.VlCln_Emp(NFeIxtato.EJCmpVnd.NmCln_Emp.Nome))
+        Assert.Equal("CONSTRUTORA CLIENTE SA", v.VlCln_Cli(NFeIxtato.EJCmpVnd.NmCln_Cli.Nome))
+        Assert.Equal("VENDEDOR UM", v.VlCln_Ven(NFeIxtato.EJCmpVnd.NmCln_Ven.Nome))
+        Assert.Equal("4", v.VlCln_Crg(NFeIxtato.EJCmpVnd.NmCln_Crg.Transportador))
+        Assert.Equal("ABC1234", v.VlCln_Tra(NFeIxtato.EJCmpVnd.NmCln_Tra.Placa))
+        Assert.Equal(2, v.CmpVndItmRows)
+        Assert.Equal("2", v.VlCln_CmpVndItm(NFeIxtato.EJCmpVnd.NmCln_CmpVndItm.Codigo, 1))
+        Assert.Equal("600", v.VlCln_CmpVndItm(NFeIxtato.EJCmpVnd.NmCln_CmpVndItm.PrCusto, 1))
+        Assert.Equal("00000011", v.VlCln_CmpVndItmPRO(NFeIxtato.EJCmpVnd.NmCln_Item.Codigo, 1))
+        Assert.Equal("800", v.VlCln_CmpVndItmPRO(NFeIxtato.EJCmpVnd.NmCln_Item.PrCusto, 1))
+        Assert.Equal("CAIBRO DE MACARANDUBA 5X6CM", v.VlCln_CmpVndItmPRO(NFeIxtato.EJCmpVnd.NmCln_Item.I04_Descricao, 1))
+        Assert.Equal(1, v.CmpVndPrcRows)
+        Assert.Equal("4650", v.VlCln_CmpVndPrc(NFeIxtato.EJCmpVnd.NmCln_CmpVndPrc.Valor))
+    End Sub
+
+    <Theory>
+    <InlineData("DELETE FROM tblCmpVnd", " Registro de CmpVnd :1.V.25 Inválido!")>
+    <InlineData("DELETE FROM tblEmpresa", "Registro de Empresa :1 Registro de CmpVnd :1.V.25 Inválido!")>
+    <InlineData("DELETE FROM tblCliente", "Registro de Forn/Clin :00000002 Registro de CmpVnd :1.V.25 Inválido!")>
+    <InlineData("DELETE FROM tblCarga", "Registro de Carga :5 Registro de CmpVnd :1.V.25 Inválido!")>
+    <InlineData("DELETE FROM tblTransportador", "Registro de Trnasportador :4 na CmpVnd :1.V.25 Inválido!")>
+    Public Sub SetarRegVenda_diz_qual_registro_falta(sql As String, mensagem As String)
+        Dim v As NFeIxtato.EJCmpVnd = Venda(sql)
+        Assert.Equal(mensagem, v.SetarRegVenda())
+    End Sub
+
+    <Fact>
+    Public Sub SetarRegVenda_sem_arquivo_lanca_excecao()
+        Dim v As NFeIxtato.EJCmpVnd = New NFeIxtato("1", "25", Path.Combine(pasta, "NaoExiste.mdb")).Gnt24CmpVnd
+        Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Function() v.SetarRegVenda())
+        Assert.Contains("NaoExiste.mdb", ex.Message)
     End Sub
 
 End Class

@@ -91,4 +91,26 @@ Public Module Servicos
         Return arquivo
     End Function
 
+    ''' <summary>
+    ''' Makes an A1 test certificate with openssl, in the PKCS#12 form Mono reads, and points the
+    ''' RDI.NFe2 stand-in at it through its settings.
+    ''' </summary>
+    Public Function CriarCertificado(pasta As String) As String
+        Dim pfx As String = Path.Combine(pasta, "certificado.pfx")
+        Dim pem As String = Path.Combine(pasta, "certificado.pem")
+        Dim chave As String = Path.Combine(pasta, "chave.pem")
+        For Each args As String In {
+            "req -x509 -newkey rsa:2048 -nodes -days 30 -subj ""/CN=MADEIREIRA MODELO LTDA:11222333000181"" -keyout """ & chave & """ -out """ & pem & """",
+            "pkcs12 -export -in """ & pem & """ -inkey """ & chave & """ -out """ & pfx & """ -passout pass:senha -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1"}
+            Dim psi As New ProcessStartInfo("openssl", args) With {.UseShellExecute = False, .RedirectStandardError = True}
+            Using p As Process = Process.Start(psi)
+                p.StandardError.ReadToEnd()
+                p.WaitForExit()
+            End Using
+        Next
+        Environment.SetEnvironmentVariable("NFE_CERTIFICADO_PFX", pfx)
+        Environment.SetEnvironmentVariable("NFE_CERTIFICADO_SENHA", "senha")
+        Return pfx
+    End Function
+
 End Module
