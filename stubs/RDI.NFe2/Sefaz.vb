@@ -35,7 +35,8 @@ Namespace Business
         End Function
 
         ''' <summary>
-        ''' Receives a lot (enviNFe): 103 and a receipt number, or 225 for a malformed lot.
+        ''' Receives a lot (enviNFe): 103 and a receipt number, or 225 for a malformed lot (no NF-e,
+        ''' or an idLote that is not 1 to 15 digits).
         ''' </summary>
         Public Shared Function Autorizar(xmlEnvio As String, tpAmb As TAmb, uf As String) As String
             Dim ret As New TRetEnviNFe With {.versao = "3.10", .tpAmb = tpAmb, .verAplic = VerAplic, .cUF = CodigoUF(uf), .dhRecbto = Agora()}
@@ -48,7 +49,8 @@ Namespace Business
                 End If
             Catch ex As XmlException
             End Try
-            If notas.Count = 0 OrElse doc.DocumentElement.Item("idLote", NS) Is Nothing Then
+            Dim idLote As XmlElement = If(notas.Count = 0, Nothing, doc.DocumentElement.Item("idLote", NS))
+            If idLote Is Nothing OrElse Not Text.RegularExpressions.Regex.IsMatch(idLote.InnerText, "^[0-9]{1,15}$") Then
                 ret.cStat = "225"
                 ret.xMotivo = "Rejeição: Falha no Schema XML do lote de NFe"
                 Return XMLUtils.GetXML(ret, VersaoXML.v_NT2013_005)
