@@ -36,7 +36,9 @@ export MONO_IOMAP=all LANG=pt_BR.UTF-8
 export http_proxy="http://127.0.0.1:$ENT_CEP_PORT" no_proxy="127.0.0.1,localhost"
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48"
 set +e
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner/xunit.console.exe" tests/bin/Debug/Enterprise.Tests.dll -parallel none -noshadow -xml "$trabalho/resultado.xml" "$@"
+# A home of their own keeps the settings the tests save (Mono's registry) out of the user's.
+mkdir -p "$trabalho/home"
+HOME="$trabalho/home" xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner/xunit.console.exe" tests/bin/Debug/Enterprise.Tests.dll -parallel none -noshadow -xml "$trabalho/resultado.xml" "$@"
 rc=$?
 set -e
 /usr/bin/python3 - "$trabalho/resultado.xml" <<'PY'
