@@ -65,10 +65,15 @@ Public Class HtmlDocument
     End Property
 
     ''' <summary>
-    ''' Opens the file through the shell, in the program the system associates with it.
+    ''' Opens the file in the program the system associates with it: through the shell on Windows,
+    ''' through xdg-open elsewhere, where Mono's shell does not open documents.
     ''' </summary>
     Public Shared Sub AbrirNoBrowserExternoViaDiagnostics(ByVal caminho As String)
-        System.Diagnostics.Process.Start(caminho)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", """" & caminho & """")
+        Else
+            System.Diagnostics.Process.Start(caminho)
+        End If
     End Sub
 
 End Class
