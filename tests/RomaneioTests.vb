@@ -82,6 +82,43 @@ Public Class RomaneioTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Runs the action and closes each message box it shows, returning their texts.
+    ''' </summary>
+    Private Shared Function Mensagens(acao As Action) As List(Of String)
+        Dim textos As New List(Of String)
+        Using relogio As New Timer With {.Interval = 100}
+            AddHandler relogio.Tick, Sub()
+                                         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                             If f.GetType().Name.Contains("MessageBox") Then
+                                                 textos.Add(f.Text)
+                                                 f.Close()
+                                             End If
+                                         Next
+                                     End Sub
+            relogio.Start()
+            acao()
+        End Using
+        Return textos
+    End Function
+
+    <Fact>
+    Public Sub Nova_pilha_exige_as_quatro_grandezas()
+        Using frm As frmRomaneio = NovoRomaneio(String.Empty)
+            frm.cboGrndzENT_Esp.SelectedIndex = 1
+            frm.cboGrndzENT_Lrg.SelectedIndex = 1
+            frm.cboGrndzENT_Cmp.SelectedIndex = 0
+            frm.cboGrndzSAD_Volume.SelectedIndex = 2
+            Dim textos As List(Of String) = Mensagens(Sub() frm.btnNewPilha.PerformClick())
+            Assert.Single(textos)
+            Assert.Empty(frm.MyRom.lstPILHAS)
+            Assert.Same(frm.cboGrndzENT_Cmp, frm.ActiveControl)
+            frm.cboGrndzENT_Cmp.SelectedIndex = 2
+            Assert.Empty(Mensagens(Sub() frm.btnNewPilha.PerformClick()))
+            Assert.Single(frm.MyRom.lstPILHAS)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Salvar_e_abrir_msrom_mantem_cabecalho_emissor_pilhas_e_unidades()
         Dim arquivo As String = Path.Combine(pasta, "romaneio.msrom")
@@ -116,6 +153,16 @@ Public Class RomaneioTests
                 Assert.Equal("00000010", .lstPILHAS(0).lstPCs.Single().ERP_CodItem)
             End With
             Assert.Equal("CONSTRUTORA GAMA", aberto.txtRomCliente.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Salvar_com_o_arquivo_sumido_pergunta_por_outro_caminho()
+        Using frm As frmRomaneio = NovoRomaneio(String.Empty)
+            Dim sumido As String = Path.Combine(pasta, "sumido.msrom")
+            frm.MyRom.MyPathFile = sumido
+            Assert.Single(Mensagens(Sub() frm.SalvarRomaneio()))
+            Assert.False(File.Exists(sumido))
         End Using
     End Sub
 
