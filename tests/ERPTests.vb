@@ -34,8 +34,7 @@ Public Class ERPTests
     End Sub
 
     Private Function Venda(ParamArray ajustes() As String) As NFeIxtato.EJCmpVnd
-        Dim sql As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "dados", "venda.sql"))
-        Dim banco As String = CriarBancoERP(Path.Combine(pasta, "Gerentao.mdb"), {sql}.Concat(ajustes).ToArray())
+        Dim banco As String = CriarBancoVenda(pasta, ajustes)
         Return New NFeIxtato("1", "25", banco).Gnt24CmpVnd
     End Function
 

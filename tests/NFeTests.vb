@@ -12,13 +12,9 @@ Public Class NFeTests
     Private ReadOnly pasta As String = NovaPasta()
     Private Const Chave As String = "15261211222333000181550010000010011123456780"
 
-    Private Function Dados(arquivo As String) As String
-        Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "dados", arquivo)
-    End Function
-
     ''' <summary>The sample sale, with the given SQL run after it, and SetarRegVenda done.</summary>
     Private Function NovaNFe(ParamArray ajustes() As String) As NFeIxtato
-        Dim banco As String = CriarBancoERP(Path.Combine(pasta, "Gerentao.mdb"), {File.ReadAllText(Dados("venda.sql"))}.Concat(ajustes).ToArray())
+        Dim banco As String = CriarBancoVenda(pasta, ajustes)
         Dim nfe As New NFeIxtato("1", "25", banco)
         nfe.Pasta_ME = pasta
         nfe.strXsdPath = Dados("nfe_v3.10.xsd")

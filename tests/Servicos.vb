@@ -113,4 +113,16 @@ Public Module Servicos
         Return pfx
     End Function
 
+    ''' <summary>A file of the test data (tests/dados).</summary>
+    Public Function Dados(arquivo As String) As String
+        Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "dados", arquivo)
+    End Function
+
+    ''' <summary>
+    ''' The ERP database with the sample sale of tests/dados/venda.sql, then the given SQL.
+    ''' </summary>
+    Public Function CriarBancoVenda(pasta As String, ParamArray ajustes() As String) As String
+        Return CriarBancoERP(Path.Combine(pasta, "Gerentao.mdb"), {File.ReadAllText(Dados("venda.sql"))}.Concat(ajustes).ToArray())
+    End Function
+
 End Module

@@ -9,14 +9,10 @@ Public Class TransmissaoTests
 
     Private ReadOnly pasta As String = NovaPasta()
 
-    Private Function Dados(arquivo As String) As String
-        Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "dados", arquivo)
-    End Function
-
     ''' <summary>The sample sale produced and signed, as frmMain runs it up to Xml02.</summary>
     Private Function Assinada(logo As String) As NFeIxtato
         CriarCertificado(pasta)
-        Dim banco As String = CriarBancoERP(Path.Combine(pasta, "Gerentao.mdb"), File.ReadAllText(Dados("venda.sql")))
+        Dim banco As String = CriarBancoVenda(pasta)
         Dim nfe As New NFeIxtato("1", "25", banco) With {.Pasta_ME = pasta, .strXsdPath = Dados("nfe_v3.10.xsd"), .strLogoPath = logo}
         Assert.Equal("Sucesso", nfe.Gnt24CmpVnd.SetarRegVenda)
         Assert.True(NFeIxtato.Xml01_ProduzirGnt24(nfe, nfe.Gnt24CmpVnd))
