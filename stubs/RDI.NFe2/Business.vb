@@ -38,15 +38,9 @@ Namespace Business
             If nomeCertificado <> String.Empty Then DefineNomeCertificado(nomeCertificado)
         End Sub
 
-        Public ReadOnly Property Ambiente As TAmb
+        Private ReadOnly Property Ambiente As TAmb
             Get
                 Return If(_producao, TAmb.Item1, TAmb.Item2)
-            End Get
-        End Property
-
-        Public ReadOnly Property TipoDeConexao As TipoConexao
-            Get
-                Return _tipoConexao
             End Get
         End Property
 
