@@ -10,14 +10,15 @@ Public Class CaixasRotuladasTests
     <Fact>
     Public Sub WebLabeledTextBox_monta_no_Panel_e_formata()
         Dim painel As New Wc.Panel
-        Dim qtd As New WebLabeledTextBox(Metodos.TipoDado.Inteiro, True, "Qtd", "txtQtd", WebLabeledTextBox.Disposicao.TextBoxAfterLabel, painel, False, True)
+        Dim qtd As New WebLabeledTextBox(Metodos.TipoDado.Inteiro, True, "Qtd", "txtQtd", WebLabeledTextBox.Disposicao.TextBoxUnderLabel, painel, False, True)
         Dim obj As New WebLabeledTextBox(Metodos.TipoDado.Objeto, False, "Anexo", WebLabeledTextBox.Disposicao.TextBoxBeforeLabel, painel, True, True)
         Assert.Same(qtd.lblValor, painel.Controls(0))
-        Assert.Same(qtd.txtValor, painel.Controls(1))
-        Assert.IsType(Of Wc.Label)(painel.Controls(2))
-        Assert.Same(obj.txtValor, painel.Controls(3))
+        Assert.IsType(Of Wc.Label)(painel.Controls(1))
+        Assert.Same(qtd.txtValor, painel.Controls(2))
+        Assert.IsType(Of Wc.Label)(painel.Controls(3))
+        Assert.Same(obj.txtValor, painel.Controls(4))
         Assert.True(obj.TemBotoes And obj.TemDropDownList)
-        Assert.Equal(10, painel.Controls.Count)
+        Assert.Equal(11, painel.Controls.Count)
         qtd.txtValor.Text = "1234,6"
         Assert.Equal("1.235", qtd.FormatarCaixaTexto())
     End Sub

@@ -221,7 +221,7 @@ Imports System.Web.UI.WebControls
         Select Case MinhaDisposicao
             Case Disposicao.TextBoxAfterLabel, Disposicao.TextBoxUnderLabel
                 ControleConteiner.Controls.Add(lblValor)
-                If Me.MinhaDisposicao = Disposicao.TextBoxUnderLabel Then ControleConteiner.Controls.Add(_lblQuebra)
+                If Me.MinhaDisposicao = Disposicao.TextBoxUnderLabel Then ControleConteiner.Controls.Add(New Label With {.Enabled = False, .Text = sBr})
                 ControleConteiner.Controls.Add(txtValor)
                 If Me.TemDateTimePicker Then ControleConteiner.Controls.Add(dtpValor)
                 If Me.TemDropDownList Then ControleConteiner.Controls.Add(ddlValor)
@@ -239,7 +239,7 @@ Imports System.Web.UI.WebControls
                     ControleConteiner.Controls.Add(btnArquivoExcluir)
                     ControleConteiner.Controls.Add(btnArquivoVisualizar)
                 End If
-                If Me.MinhaDisposicao = Disposicao.TextBoxOnLabel Then ControleConteiner.Controls.Add(_lblQuebra)
+                If Me.MinhaDisposicao = Disposicao.TextBoxOnLabel Then ControleConteiner.Controls.Add(New Label With {.Enabled = False, .Text = sBr})
                 ControleConteiner.Controls.Add(lblValor)
         End Select
         ' Every arrangement ends with the break label, so the next field added to the same panel
