@@ -59,10 +59,17 @@ Namespace Business
                 End If
                 y += 8
                 linha("PRODUTOS", negrito)
-                linha("Código      Descrição                                   Qtd          Unitário        Total", negrito)
+                Dim colunas As Double() = {x, x + 60, x + 330, x + 400, x + 470}
+                Dim tabela = Sub(celulas As String(), f As XFont)
+                                 For i As Integer = 0 To celulas.Length - 1
+                                     g.DrawString(If(celulas(i), String.Empty), f, XBrushes.Black, New XPoint(colunas(i), y))
+                                 Next
+                                 y += f.Size + 5
+                             End Sub
+                tabela({"Código", "Descrição", "Qtd", "Unitário", "Total"}, negrito)
                 For Each det As TNFeInfNFeDet In If(inf.det, New TNFeInfNFeDet() {})
                     With det.prod
-                        linha(.cProd.PadRight(12) & Left(.xProd, 40).PadRight(44) & .qCom.PadLeft(10) & .vUnCom.PadLeft(16) & .vProd.PadLeft(14), normal)
+                        tabela({.cProd, Left(.xProd, 45), .qCom, .vUnCom, .vProd}, normal)
                     End With
                 Next
                 y += 8
