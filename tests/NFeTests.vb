@@ -12,19 +12,8 @@ Public Class NFeTests
     Private ReadOnly pasta As String = NovaPasta()
     Private Const Chave As String = "15261211222333000181550010000010011123456780"
 
-    ''' <summary>The sample sale, with the given SQL run after it, and SetarRegVenda done.</summary>
-    Private Function NovaNFe(ParamArray ajustes() As String) As NFeIxtato
-        Dim banco As String = CriarBancoVenda(pasta, ajustes)
-        Dim nfe As New NFeIxtato("1", "25", banco)
-        nfe.Pasta_ME = pasta
-        nfe.strXsdPath = Dados("nfe_v3.10.xsd")
-        nfe.strLogoPath = Dados("logo.png")
-        Assert.Equal(NFeIxtato.NFeRET_Sucesso, nfe.Gnt24CmpVnd.SetarRegVenda())
-        Return nfe
-    End Function
-
     Private Function Produzir(ParamArray ajustes() As String) As XmlDocument
-        Dim nfe As NFeIxtato = NovaNFe(ajustes)
+        Dim nfe As NFeIxtato = NovaNFe(pasta, ajustes)
         Assert.True(NFeIxtato.Xml01_ProduzirGnt24(nfe, nfe.Gnt24CmpVnd))
         Dim doc As New XmlDocument
         doc.Load(nfe.strXmlNaoAssinadoPath)
@@ -36,14 +25,6 @@ Public Class NFeTests
         ns.AddNamespace("n", XMLUtils.NamespaceNFe)
         Dim no As XmlNode = doc.SelectSingleNode(Text.RegularExpressions.Regex.Replace(caminho, "(?<=/)([A-Za-z])", "n:$1"), ns)
         Return If(no Is Nothing, Nothing, no.InnerText)
-    End Function
-
-    Private Function Assinada() As NFeIxtato
-        CriarCertificado(pasta)
-        Dim nfe As NFeIxtato = NovaNFe()
-        Assert.True(NFeIxtato.Xml01_ProduzirGnt24(nfe, nfe.Gnt24CmpVnd))
-        Assert.Equal(NFeIxtato.NFeRET_Sucesso, NFeIxtato.Xml02_Assinar(nfe))
-        Return nfe
     End Function
 
     <Fact>
@@ -111,7 +92,7 @@ Public Class NFeTests
     <InlineData("B22_tpEmis = '8'", "Parser_Gnt24_B22_to_SchemaXMLTNFeInfNFeIdeTpEmis")>
     <InlineData("X02_ModalidadeFrete = '5'", "Parser_Gnt24_X02_to_SchemaXML310_TNFeInfNFeTranspModFrete")>
     Public Sub Xml01_recusa_campos_fora_das_tabelas(campo As String, parser As String)
-        Dim nfe As NFeIxtato = NovaNFe("UPDATE tblCmpVnd SET " & campo)
+        Dim nfe As NFeIxtato = NovaNFe(pasta, "UPDATE tblCmpVnd SET " & campo)
         Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Function() NFeIxtato.Xml01_ProduzirGnt24(nfe, nfe.Gnt24CmpVnd))
         Assert.StartsWith(parser, ex.Message)
     End Sub
@@ -128,7 +109,7 @@ Public Class NFeTests
 
     <Fact>
     Public Sub Ocorrencias_sao_registradas_e_repassadas_pelo_evento()
-        Dim nfe As NFeIxtato = NovaNFe()
+        Dim nfe As NFeIxtato = NovaNFe(pasta)
         Dim recebidas As New List(Of String)
         AddHandler nfe.OcorrenciaAdionada, Sub(ByRef o As NFeIxtato.LogOcorrencias.Ocorrencia) recebidas.Add(o.NomeAlgoritimo)
         NFeIxtato.Xml01_ProduzirGnt24(nfe, nfe.Gnt24CmpVnd)
@@ -141,7 +122,7 @@ Public Class NFeTests
 
     <Fact>
     Public Sub Xml02_assina_e_a_assinatura_confere()
-        Dim nfe As NFeIxtato = Assinada()
+        Dim nfe As NFeIxtato = NFeAssinada(pasta)
         Dim doc As New XmlDocument With {.PreserveWhitespace = True}
         doc.Load(nfe.strXmlAssinadoPath)
         Dim sig As New SignedXml(doc)
@@ -154,7 +135,7 @@ Public Class NFeTests
     <Fact>
     Public Sub Xml02_recusa_modelo_ou_ambiente_fora_das_listas()
         CriarCertificado(pasta)
-        Dim nfe As NFeIxtato = NovaNFe()
+        Dim nfe As NFeIxtato = NovaNFe(pasta)
         NFeIxtato.Xml01_ProduzirGnt24(nfe, nfe.Gnt24CmpVnd)
         nfe.TNFe.infNFe.ide.mod = CType(7, TMod)
         Assert.Equal("Campo B06.mod não informado nem NF-e e nem NFC-e", NFeIxtato.Xml02_Assinar(nfe))
@@ -166,7 +147,7 @@ Public Class NFeTests
 
     <Fact>
     Public Sub Xml03_valida_e_relata_os_erros()
-        Dim nfe As NFeIxtato = Assinada()
+        Dim nfe As NFeIxtato = NFeAssinada(pasta)
         Assert.Equal(NFeIxtato.NFeRET_Sucesso, NFeIxtato.Xml03_Validar(nfe))
         File.WriteAllText(nfe.strXmlAssinadoPath, File.ReadAllText(nfe.strXmlAssinadoPath).Replace("<mod>55</mod>", "<mod>99</mod>"))
         Dim retorno As String = NFeIxtato.Xml03_Validar(nfe)

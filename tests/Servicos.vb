@@ -1,3 +1,5 @@
+Imports Ixtato.RdiNFe
+
 ''' <summary>
 ''' Where the tests find the services that tests/run.sh starts on this machine, and how they run a
 ''' program as a user runs it.
@@ -123,6 +125,25 @@ Public Module Servicos
     ''' </summary>
     Public Function CriarBancoVenda(pasta As String, ParamArray ajustes() As String) As String
         Return CriarBancoERP(Path.Combine(pasta, "Gerentao.mdb"), {File.ReadAllText(Dados("venda.sql"))}.Concat(ajustes).ToArray())
+    End Function
+
+    ''' <summary>
+    ''' The NF-e of the sample sale (company 1, sale 25), with the given SQL run after the data, its
+    ''' XML folder, XSD and logo set and SetarRegVenda done, as 001's frmMain starts it.
+    ''' </summary>
+    Public Function NovaNFe(pasta As String, ParamArray ajustes() As String) As NFeIxtato
+        Dim nfe As New NFeIxtato("1", "25", CriarBancoVenda(pasta, ajustes)) With {.Pasta_ME = pasta, .strXsdPath = Dados("nfe_v3.10.xsd"), .strLogoPath = Dados("logo.png")}
+        Assert.Equal(NFeIxtato.NFeRET_Sucesso, nfe.Gnt24CmpVnd.SetarRegVenda())
+        Return nfe
+    End Function
+
+    ''' <summary>The sample sale produced and signed, as frmMain runs it up to Xml02.</summary>
+    Public Function NFeAssinada(pasta As String) As NFeIxtato
+        CriarCertificado(pasta)
+        Dim nfe As NFeIxtato = NovaNFe(pasta)
+        Assert.True(NFeIxtato.Xml01_ProduzirGnt24(nfe, nfe.Gnt24CmpVnd))
+        Assert.Equal(NFeIxtato.NFeRET_Sucesso, NFeIxtato.Xml02_Assinar(nfe))
+        Return nfe
     End Function
 
 End Module

@@ -9,14 +9,10 @@ Public Class TransmissaoTests
 
     Private ReadOnly pasta As String = NovaPasta()
 
-    ''' <summary>The sample sale produced and signed, as frmMain runs it up to Xml02.</summary>
+    ''' <summary>The sample sale signed, with the DANFE's logo at this path.</summary>
     Private Function Assinada(logo As String) As NFeIxtato
-        CriarCertificado(pasta)
-        Dim banco As String = CriarBancoVenda(pasta)
-        Dim nfe As New NFeIxtato("1", "25", banco) With {.Pasta_ME = pasta, .strXsdPath = Dados("nfe_v3.10.xsd"), .strLogoPath = logo}
-        Assert.Equal("Sucesso", nfe.Gnt24CmpVnd.SetarRegVenda)
-        Assert.True(NFeIxtato.Xml01_ProduzirGnt24(nfe, nfe.Gnt24CmpVnd))
-        Assert.Equal("Sucesso", NFeIxtato.Xml02_Assinar(nfe))
+        Dim nfe As NFeIxtato = NFeAssinada(pasta)
+        nfe.strLogoPath = logo
         Return nfe
     End Function
 
