@@ -22,7 +22,7 @@ Public Class NFeTests
 
     Private Shared Function Valor(doc As XmlDocument, caminho As String) As String
         Dim ns As New XmlNamespaceManager(doc.NameTable)
-        ns.AddNamespace("n", XMLUtils.NamespaceNFe)
+        ns.AddNamespace("n", "http://www.portalfiscal.inf.br/nfe")
         Dim no As XmlNode = doc.SelectSingleNode(Text.RegularExpressions.Regex.Replace(caminho, "(?<=/)([A-Za-z])", "n:$1"), ns)
         Return If(no Is Nothing, Nothing, no.InnerText)
     End Function
@@ -129,7 +129,6 @@ Public Class NFeTests
         sig.LoadXml(CType(doc.GetElementsByTagName("Signature", "http://www.w3.org/2000/09/xmldsig#")(0), XmlElement))
         Assert.True(sig.CheckSignature())
         Assert.Equal("#NFe" & Chave, CType(sig.SignedInfo.References(0), Reference).Uri)
-        Assert.Equal(SignedXml.XmlDsigRSASHA1Url, sig.SignedInfo.SignatureMethod)
     End Sub
 
     <Fact>

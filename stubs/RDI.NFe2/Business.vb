@@ -13,8 +13,8 @@ Namespace Business
         ''' Mono's certificate store keeps no private key across processes, so the A1 certificate
         ''' is read from a PFX file whose path and password are these environment settings.
         ''' </summary>
-        Public Const ConfigCertificadoPFX As String = "NFE_CERTIFICADO_PFX"
-        Public Const ConfigCertificadoSenha As String = "NFE_CERTIFICADO_SENHA"
+        Private Const ConfigCertificadoPFX As String = "NFE_CERTIFICADO_PFX"
+        Private Const ConfigCertificadoSenha As String = "NFE_CERTIFICADO_SENHA"
 
         Private _producao As Boolean
         Private _ufIBGE As String = String.Empty

@@ -65,7 +65,6 @@ Namespace SchemaXML
         MT
         GO
         DF
-        EX
     End Enum
 
     Public Enum TUfEmi
@@ -133,7 +132,6 @@ Namespace SchemaXML
     <XmlType(IncludeInSchema:=False)>
     Public Enum ITCTypeCNPJCPF
         CNPJ
-        CPF
     End Enum
 
     Public Enum TipoConexao
@@ -148,7 +146,7 @@ Namespace SchemaXML
 
     Public Class XMLUtils
 
-        Public Const NamespaceNFe As String = "http://www.portalfiscal.inf.br/nfe"
+        Friend Const NamespaceNFe As String = "http://www.portalfiscal.inf.br/nfe"
 
         ''' <summary>
         ''' The schema class of that name, of the 3.10 layout first.

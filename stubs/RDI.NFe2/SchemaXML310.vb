@@ -60,7 +60,7 @@ Namespace SchemaXML310
 
     <XmlType([Namespace]:=NS)>
     Public Class TNFeInfNFeEmit
-        <XmlElement("CNPJ", GetType(String)), XmlElement("CPF", GetType(String)), XmlChoiceIdentifier("ItemElementName")>
+        <XmlElement("CNPJ", GetType(String)), XmlChoiceIdentifier("ItemElementName")>
         Public Item As String
         <XmlIgnore()> Public ItemElementName As ITCTypeCNPJCPF
         Public xNome As String
@@ -334,16 +334,13 @@ Namespace SchemaXML310
 
     <XmlType(IncludeInSchema:=False)>
     Public Enum ItemsChoiceType3
-        vBC
         pCOFINS
-        qBCProd
-        vAliqProd
     End Enum
 
     <XmlType([Namespace]:=NS)>
     Public Class TNFeInfNFeDetImpostoCOFINSCOFINSOutr
         Public CST As TNFeInfNFeDetImpostoCOFINSCOFINSOutrCST
-        <XmlElement("vBC", GetType(String)), XmlElement("pCOFINS", GetType(String)), XmlElement("qBCProd", GetType(String)), XmlElement("vAliqProd", GetType(String)), XmlChoiceIdentifier("ItemsElementName")>
+        <XmlElement("pCOFINS", GetType(String)), XmlChoiceIdentifier("ItemsElementName")>
         Public Items As String()
         <XmlIgnore()> Public ItemsElementName As ItemsChoiceType3()
         Public vCOFINS As String
@@ -375,16 +372,13 @@ Namespace SchemaXML310
 
     <XmlType(IncludeInSchema:=False)>
     Public Enum ItemsChoiceType5
-        balsa
-        reboque
-        vagao
         veicTransp
     End Enum
 
     <XmlType([Namespace]:=NS)>
     Public Class TNFeInfNFeTransp
         Public modFrete As TNFeInfNFeTranspModFrete
-        <XmlElement("veicTransp", GetType(TVeiculo)), XmlElement("reboque", GetType(TVeiculo)), XmlElement("vagao", GetType(String)), XmlElement("balsa", GetType(String)), XmlChoiceIdentifier("ItemsElementName")>
+        <XmlElement("veicTransp", GetType(TVeiculo)), XmlChoiceIdentifier("ItemsElementName")>
         Public Items As Object()
         <XmlIgnore()> Public ItemsElementName As ItemsChoiceType5()
     End Class
@@ -490,7 +484,6 @@ Namespace SchemaXML310
     Public Enum TNFeInfNFeIdeIndPag
         <XmlEnum("0")> Item0
         <XmlEnum("1")> Item1
-        <XmlEnum("2")> Item2
     End Enum
 
     Public Enum TNFeInfNFeIdeTpNF
@@ -536,9 +529,6 @@ Namespace SchemaXML310
 
     Public Enum TProcEmi
         <XmlEnum("0")> _0
-        <XmlEnum("1")> _1
-        <XmlEnum("2")> _2
-        <XmlEnum("3")> _3
     End Enum
 
     ''' <summary>
@@ -566,7 +556,6 @@ Namespace SchemaXML310
     End Enum
 
     Public Enum TNFeInfNFeDetProdIndTot
-        <XmlEnum("0")> _0
         <XmlEnum("1")> _1
     End Enum
 
@@ -622,8 +611,6 @@ Namespace SchemaXML310
 
     Public Enum TNFeInfNFeDetImpostoICMSICMS40CST
         <XmlEnum("40")> _40
-        <XmlEnum("41")> _41
-        <XmlEnum("50")> _50
     End Enum
 
     Public Enum TNFeInfNFeDetImpostoICMSICMS51CST
@@ -754,28 +741,18 @@ Namespace SchemaXML310
 
     Public Enum TNFeInfNFePagTPag
         <XmlEnum("01")> _01
-        <XmlEnum("02")> _02
         <XmlEnum("03")> _03
-        <XmlEnum("04")> _04
-        <XmlEnum("05")> _05
-        <XmlEnum("10")> _10
-        <XmlEnum("11")> _11
-        <XmlEnum("12")> _12
-        <XmlEnum("13")> _13
-        <XmlEnum("99")> _99
     End Enum
 
+    ''' <summary>
+    ''' 005 sets tBand to Nothing, which is this first value.
+    ''' </summary>
     Public Enum TNFeInfNFePagCardTBand
         <XmlEnum("01")> _01
-        <XmlEnum("02")> _02
-        <XmlEnum("03")> _03
-        <XmlEnum("04")> _04
-        <XmlEnum("99")> _99
     End Enum
 
     Public Enum TEnviNFeIndSinc
         <XmlEnum("0")> Item0
-        <XmlEnum("1")> Item1
     End Enum
 #End Region
 

@@ -133,7 +133,6 @@ Namespace Business
         Private Shared Function CampoDivergente(inf As XmlElement, chave As String) As String
             Dim dhEmi As String = Texto(inf, "ide", "dhEmi")
             Dim documento As String = Texto(inf, "emit", "CNPJ")
-            If documento = String.Empty Then documento = Texto(inf, "emit", "CPF")
             Dim partes As New List(Of Tuple(Of String, String, String)) From {
                 Tuple.Create("cUF", Texto(inf, "ide", "cUF"), chave.Substring(0, 2)),
                 Tuple.Create("AAMM", If(dhEmi.Length >= 7, dhEmi.Substring(2, 2) & dhEmi.Substring(5, 2), dhEmi), chave.Substring(2, 4)),

@@ -49,13 +49,10 @@ Public Class HtmlDocument
         End Try
     End Function
 
-    Public Property FontPadrao() As HtmlFont
+    Public ReadOnly Property FontPadrao() As HtmlFont
         Get
             Return _FontPadrao
         End Get
-        Set(ByVal value As HtmlFont)
-            _FontPadrao = value
-        End Set
     End Property
 
     Public ReadOnly Property MeuCaminhoArquivoHtml() As String
