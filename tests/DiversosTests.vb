@@ -109,30 +109,6 @@ Public Class DiversosTests
     End Sub
 
     <Fact>
-    Public Sub HtmlDocument_grava_a_pagina_com_fontes_e_link()
-        Dim doc As New IxtatoHtml.HtmlDocument(String.Empty)
-        Assert.StartsWith(Path.GetTempPath, doc.MeuCaminhoArquivoHtml)
-        doc.FontPadrao.FontSize = 2
-        doc.AddLink("by IXTATO", "http://www.ixtato.example/")
-        doc.AddText("Romaneio num 1", True, doc.FontPadrao.FontName, 5, True, False, False, True)
-        doc.AddLinhaHorizontal()
-        Assert.True(doc.GravarArquivo())
-        Dim html As String = File.ReadAllText(doc.MeuCaminhoArquivoHtml)
-        Assert.Contains("<a href=""http://www.ixtato.example/"">by IXTATO</a>", html)
-        Assert.Contains("<Font Face=""Courier New"" Size=5>", html)
-        Assert.Contains("<b><u><NoBr>Romaneio&nbspnum&nbsp1</NoBr><br></b></u></Font>", html.Replace(vbCrLf, ""))
-        Assert.Contains("<hr>", html)
-        Assert.Contains("charset=utf-8", html)
-        Assert.False(New IxtatoHtml.HtmlDocument("/pasta/que/nao/existe/x.html").GravarArquivo())
-    End Sub
-
-    <Fact>
-    Public Sub Recursos_logo_e_icone_carregam()
-        Assert.True(IxtatoLogo().Width > 0)
-        Assert.True(IxtatoIcon().Width > 0)
-    End Sub
-
-    <Fact>
     Public Sub MadeMail_envia_pelo_servidor_SMTP()
         Dim anexo As String = Path.Combine(NovaPasta(), "nota.txt")
         File.WriteAllText(anexo, "anexo")

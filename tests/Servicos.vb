@@ -46,6 +46,7 @@ Public Module Servicos
 
     ''' <summary>
     ''' Runs a program of the build under Mono with its own temp folder; returns what it printed.
+    ''' Fails when the program exits non-zero or ends on an unhandled exception.
     ''' </summary>
     Public Function Executar(exe As String, pastaTemp As String, ParamArray args() As String) As String
         Dim psi As New ProcessStartInfo("mono")
@@ -61,6 +62,8 @@ Public Module Servicos
         Using p As Process = Process.Start(psi)
             Dim saida As String = p.StandardOutput.ReadToEnd() & p.StandardError.ReadToEnd()
             p.WaitForExit()
+            Assert.True(p.ExitCode = 0, exe & " saiu com " & p.ExitCode & ": " & saida)
+            Assert.DoesNotContain("Unhandled Exception", saida)
             Return saida
         End Using
     End Function

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Example of 004's WebLabeledTextBox: the page builds its fields in a Panel. Served by xsp4 from
-''' this folder (Default.aspx, bin/).
+''' Example of 004's WebLabeledTextBox: the page builds its fields in a Panel. Served from this
+''' folder (Default.aspx, bin/) by fastcgi-mono-server4 behind nginx.
 ''' </summary>
 Public Class Pagina
     Inherits System.Web.UI.Page
