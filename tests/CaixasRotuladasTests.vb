@@ -45,4 +45,17 @@ Public Class CaixasRotuladasTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ExtrairCodigo_do_item_escolhido_nos_combos_Forms_e_Web()
+        Using cbo As New ComboBox
+            cbo.Items.AddRange({"MADEIREIRA ALFA - 00000001", "SERRARIA BETA - 00000002"})
+            cbo.SelectedIndex = 1
+            Assert.Equal(2, BaseLabeledTextBox.ExtrairCodigoFormListControl(cbo))
+        End Using
+        Dim ddl As New Wc.DropDownList
+        ddl.Items.Add("CAIBRO - 00000011")
+        ddl.SelectedIndex = 0
+        Assert.Equal(11, BaseLabeledTextBox.ExtrairCodigoWebListControl(ddl))
+    End Sub
+
 End Class

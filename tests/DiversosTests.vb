@@ -25,6 +25,8 @@ Public Class DiversosTests
         Assert.Equal("0.00", FormatNFeNumero("abc", 3, False))
         Assert.Equal("1.234,50", FormatNum("1234,5", 2))
         Assert.Equal("1.234,5", FormatNum("1234,5"))
+        Assert.Equal("12", FormatNum("12"))
+        Assert.Equal("512Bytes", retCapacidadeBytes(512))
         Assert.Equal("    12,00", FormatNum("12", 2, 9))
         Assert.Equal("1.234,50", FormatMoeda(1234.5))
         Assert.Equal("0,00", FormatMoeda("x"))
@@ -94,13 +96,19 @@ Public Class DiversosTests
         Assert.True(SalvarInfo(app, "Secao", "Chave", "valor 1"))
         SalvarInfo(app, "Secao", "Chave", "valor 2")
         Assert.Equal("valor 2", LerInfo(app, "Secao", "Chave"))
+
+        Using janela As New Form With {.Name = "frmTeste", .Width = 300, .Height = 200}
+            Form_Configs_Ler(janela, app, "Janelas", True, True, True, True, True)
+            Assert.Equal(300, janela.Width)
+            Assert.Equal(200, janela.Height)
+        End Using
     End Sub
 
     <Fact>
     Public Sub IxtatoXML_grava_e_le_nos()
         Dim arq As String = Path.Combine(NovaPasta(), "config.xml")
         Assert.Equal("", IxtatoXML.NodeRead(arq, "Banco"))
-        IxtatoXML.NodeSave(arq, "Banco", "/dados/erp.mdb")
+        Assert.True(IxtatoXML.NodeSave(arq, "Banco", "/dados/erp.mdb"))
         IxtatoXML.NodeSave(arq, "Usuario", "ana")
         IxtatoXML.NodeSave(arq, "Banco", "/dados/outro.mdb")
         Assert.Equal("/dados/outro.mdb", IxtatoXML.NodeRead(arq, "Banco"))
@@ -117,7 +125,27 @@ Public Class DiversosTests
         Dim msg As String = MensagensRecebidas().Last(Function(m) m.Contains(assunto))
         Assert.Contains("para@cliente.example", msg)
         Assert.Contains("nota.txt", msg)
-        Assert.False(MadeMail.smtpSendMail("127.0.0.1", 1, False, "u", "s", "de@empresa.example", "", assunto, "corpo", False, "para@cliente.example", ""))
+        Using New FileStream(anexo, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+        End Using
+        Assert.False(MadeMail.smtpSendMail("127.0.0.1", 1, False, "u", "s", "de@empresa.example", "", assunto, "corpo", False, "para@cliente.example", anexo))
+        Using New FileStream(anexo, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConteudoTextoArquivo_le_acentos_entre_blocos_e_arquivo_aberto_por_outro()
+        Dim arq As String = Path.Combine(NovaPasta(), "texto.txt")
+        Dim texto As String = New String("a"c, 1024) & "ção"
+        File.WriteAllText(arq, texto)
+        Using New FileStream(arq, FileMode.Open, FileAccess.Read, FileShare.Read)
+            Assert.Equal(texto, ConteudoTextoArquivo(arq))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HtmlFont_diz_se_veio_de_um_padrao()
+        Assert.True(IxtatoHtml.HtmlFont.retornarHtmlFont(IxtatoHtml.HtmlFont.HtmlFontPRE.CourNw_A4_Prtt_Sze1_BldN_ItcN_UndN_StkN_176x130).TemHtmlFontPRE)
+        Assert.False(New IxtatoHtml.HtmlFont().TemHtmlFontPRE)
     End Sub
 
     <Fact>

@@ -116,15 +116,15 @@ Imports Wk = System.Web.UI.WebControls
                 If Not IsNumeric(valorFormatar) Then valorFormatar = 0
 
                 If temDominio Then
-                    ' CInt rounds for the comparison, so "4.6" compares as 5, and a value outside
-                    ' the Integer range raises OverflowException.
-                    If CInt(valorFormatar) < dominioNumericoInferior Then
+                    ' The value is compared unrounded, so "10.4" is above a bound of 10, and a
+                    ' value outside the Integer range is clamped too.
+                    If CDbl(valorFormatar) < dominioNumericoInferior Then
                         valorFormatar = dominioNumericoInferior.ToString
                     End If
 
                     ' This check runs on the value already raised to the lower bound, so with
                     ' bounds 1 to 10, "15" becomes "10" and "-3" becomes "1".
-                    If CInt(valorFormatar) > dominioNumericoSuperior Then
+                    If CDbl(valorFormatar) > dominioNumericoSuperior Then
                         valorFormatar = dominioNumericoSuperior.ToString
                     End If
                 End If
@@ -270,14 +270,14 @@ Imports Wk = System.Web.UI.WebControls
 
     ''' <summary>
     ''' Members are resolved at run time, so the control must expose SelectedIndex and a
-    ''' SelectedItem with a Text member. This returns 0 when nothing is selected and -1 when the
-    ''' selected text has no code.
+    ''' SelectedItem whose ToString is its text (a string item, or a web ListItem). This returns 0
+    ''' when nothing is selected and -1 when the selected text has no code.
     ''' </summary>
     Private Shared Function ExtrairCodigoListControl(ByRef objControl As Object) As Integer
         If objControl.SelectedIndex = -1 Then
             Return 0
         End If
-        Return ExtrairCodigoItemListControl(objControl.SelectedItem.Text)
+        Return ExtrairCodigoItemListControl(objControl.SelectedItem.ToString)
     End Function
 
     ''' <summary>

@@ -77,6 +77,7 @@ Public Class IxtatoXML
                 End If
                 ' Save is outside any Try, so write errors reach the caller.
                 DocXML.Save(caminhoArqXML)
+                RetVal = Metodos.RV_Sucesso
         End Select
         Return RetVal
     End Function

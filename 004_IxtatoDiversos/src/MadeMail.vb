@@ -56,7 +56,8 @@ Public Class MadeMail
 
         Dim exibeNosDestinatarios As String = String.Empty
 
-        Dim msg As MailMessage
+        Dim msg As MailMessage = Nothing
+        Dim smtp As SmtpClient = Nothing
 
         ' With no recipients the send is still attempted. SmtpClient.Send then throws, and the
         ' function returns False.
@@ -97,7 +98,7 @@ Public Class MadeMail
                 End If
             Next
 
-            Dim smtp As New SmtpClient(servidorSMTP, porta)
+            smtp = New SmtpClient(servidorSMTP, porta)
 
             smtp.Credentials = New System.Net.NetworkCredential(usuario, senha)
 
@@ -112,6 +113,12 @@ Public Class MadeMail
         Catch ex As Exception
             If Dialogar Then Console.WriteLine(ex.Message)
         Finally
+            ' The attachments' files, the message and the connection are released either way.
+            For Each anexo As Attachment In anexos
+                If Not IsNothing(anexo) Then anexo.Dispose()
+            Next
+            If Not IsNothing(msg) Then msg.Dispose()
+            If Not IsNothing(smtp) Then smtp.Dispose()
             If Dialogar Then
                 If funcSucess Then
                     Console.WriteLine("email enviado com sucesso!")
@@ -134,7 +141,7 @@ Public Class MadeMail
             Dim x As Integer = 0
             Dim xx As Integer = 0
 
-            For ii = 1 To listaValores.Length
+            For ii = 1 To listaValores.Length + 1
                 ' InStr and Mid count from 1. x is the position of the last ';' found.
                 xx = InStr(x + 1, listaValores, ";")
                 If xx = 0 Then

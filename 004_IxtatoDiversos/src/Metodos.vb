@@ -96,7 +96,10 @@ Imports System.Data
     Public Const iTmNumeroTelefones As Integer = 8
 
     Public Const byJG_Usr As String = "usuario"
-    Public Const byJG_PSW As String = "<password>"
+    ''' <summary>
+    ''' Read from the environment setting IXTATO_BYJG_PSW, not kept in the code.
+    ''' </summary>
+    Public Shared ReadOnly byJG_PSW As String = Environment.GetEnvironmentVariable("IXTATO_BYJG_PSW")
 
 #Region "Atributos Privados Estáticos"
 
@@ -231,7 +234,7 @@ Imports System.Data
         Dim lstWhere As New List(Of String)
         If listaValores.Length > 0 Then
             Dim i As Integer = 0, j As Integer = 0
-            For Index As Integer = 1 To listaValores.Length
+            For Index As Integer = 1 To listaValores.Length + 1
                 j = InStr(i + 1, listaValores, ";", CompareMethod.Binary)
                 If j = 0 Then
                     If i = 0 Then
@@ -302,18 +305,22 @@ Imports System.Data
                 tmp = .FileName
             End If
         End With
+        tmpFile.Dispose()
         Return tmp
     End Function
 
     Public Shared Function ConteudoTextoArquivo(caminhoArquivo As String) As String
         Dim txt As String = String.Empty
         If File.Exists(caminhoArquivo) Then
-            Using fstream As FileStream = New FileStream(caminhoArquivo, FileMode.Open)
+            Using fstream As FileStream = New FileStream(caminhoArquivo, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Dim data() As Byte = New Byte(1024) {}
                 Dim utf8 As UTF8Encoding = New UTF8Encoding(True)
+                ' One decoder for the whole file keeps a character split between two reads whole.
+                Dim decodificador As Decoder = utf8.GetDecoder
+                Dim letras(utf8.GetMaxCharCount(data.Length) - 1) As Char
                 Dim lidos As Integer = fstream.Read(data, 0, data.Length)
                 While (lidos > 0)
-                    txt &= utf8.GetString(data, 0, lidos)
+                    txt &= New String(letras, 0, decodificador.GetChars(data, 0, lidos, letras, 0))
                     lidos = fstream.Read(data, 0, data.Length)
                 End While
             End Using
@@ -333,7 +340,7 @@ Imports System.Data
         Dim retorno As String = "Bytes"
         Dim qtdMaximaCasasDecimais As Integer = 0
         Select Case numBytes
-            Case Is < 1024 : retorno = "Bytes"
+            Case Is < 1024 : retorno = "Bytes" : retorno = FormatNum(numBytes, 0) & retorno
             Case Is < 1048576 : retorno = "KB" : retorno = FormatNum(numBytes / 1024, 2) & retorno
             Case Is < 1073741824 : retorno = "MB" : retorno = FormatNum(numBytes / 1048576, 2) & retorno
             Case Is < 1099511627776 : retorno = "GB" : retorno = FormatNum(numBytes / 1073741824, 2) & retorno
@@ -341,7 +348,7 @@ Imports System.Data
             Case Is < 1.152921504606847E+18 : retorno = "PB" : retorno = FormatNum(numBytes / 1125899906842624, 2) & retorno
             Case Is < 1.1805916207174113E+21 : retorno = "EB" : retorno = FormatNum(numBytes / 1.152921504606847E+18, 2) & retorno
             Case Is < 1.2089258196146292E+24 : retorno = "ZB" : retorno = FormatNum(numBytes / 1.1805916207174113E+21, 2) & retorno
-            Case Is < 1.2379400392853803E+27 : retorno = "YB" : retorno = FormatNum(numBytes / 1.2379400392853803E+27, 2) & retorno
+            Case Is < 1.2379400392853803E+27 : retorno = "YB" : retorno = FormatNum(numBytes / 1.2089258196146292E+24, 2) & retorno
             Case Is < 1.2676506002282294E+30 : retorno = "BB" : retorno = FormatNum(numBytes / 1.2379400392853803E+27, 2) & retorno
         End Select
         Return retorno
@@ -404,11 +411,12 @@ Imports System.Data
 #Region "Propriedades de Configuração dos Forms"
 
     Public Shared Sub Form_Configs_Ler(ByRef tmpForm As Form, cfgAPP As String, cfgSEC As String, LembrarWindowState As Boolean, LembrarLeft As Boolean, LembrarTop As Boolean, LembrarWidth As Boolean, LembrarHeight As Boolean)
-        If LembrarWindowState Then tmpForm.WindowState = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".WindowState"))
-        If LembrarLeft Then tmpForm.Left = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Left"))
-        If LembrarTop Then tmpForm.Top = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Top"))
-        If LembrarWidth Then tmpForm.Width = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Width"))
-        If LembrarHeight Then tmpForm.Height = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Height"))
+        ' A value never saved (the first run) leaves the form as it is.
+        If LembrarWindowState AndAlso LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".WindowState") <> String.Empty Then tmpForm.WindowState = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".WindowState"))
+        If LembrarLeft AndAlso LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Left") <> String.Empty Then tmpForm.Left = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Left"))
+        If LembrarTop AndAlso LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Top") <> String.Empty Then tmpForm.Top = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Top"))
+        If LembrarWidth AndAlso LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Width") <> String.Empty Then tmpForm.Width = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Width"))
+        If LembrarHeight AndAlso LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Height") <> String.Empty Then tmpForm.Height = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Height"))
     End Sub
 
     Public Shared Sub Form_Configs_Salvar(ByRef tmpForm As Form, cfgAPP As String, cfgSEC As String, SalvarWindowState As Boolean, SalvarLeft As Boolean, SalvarTop As Boolean, SalvarWidth As Boolean, SalvarHeight As Boolean, salvarSeMinimizado As Boolean)
@@ -600,7 +608,7 @@ Imports System.Data
         If decimais = -1 Then tmpDecimais = 20
         frmtNumCompleta &= New String("0"c, tmpDecimais)
         numTmp = Format$(CDbl(numTmp), frmtNumCompleta)
-        If decimais = -1 Then numTmp = Metodos.RemoverZerosADireita(numTmp)
+        If decimais = -1 Then numTmp = Metodos.RemoverZerosADireita(numTmp).TrimEnd(CChar(Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator))
         If colunas > 0 Then numTmp = Metodos.chrEsq(numTmp, colunas, charComplete)
 
         Return numTmp
@@ -670,6 +678,8 @@ Imports System.Data
                 If tmp2(i).ToString <> CharRemoveLeft Then
                     tmp2 = Mid(tmp2, i + 1)
                     Exit For
+                ElseIf i = tmp2.Length - 1 Then
+                    tmp2 = String.Empty
                 End If
             Next
         End If
@@ -678,6 +688,8 @@ Imports System.Data
                 If tmp2(i).ToString <> CharRemoveRight Then
                     tmp2 = Left(tmp2, i + 1)
                     Exit For
+                ElseIf i = 0 Then
+                    tmp2 = String.Empty
                 End If
             Next
         End If
@@ -1119,6 +1131,7 @@ Imports System.Data
                 consulta.Bairro = (ds.Tables(0).Rows(0)("bairro").ToString)
                 consulta.Cidade = (ds.Tables(0).Rows(0)("cidade").ToString)
                 consulta.UF = (ds.Tables(0).Rows(0)("uf").ToString)
+                consulta.CEP = CEP
 
             Catch ex As System.Exception
                 MessageBox.Show(ex.Message, "Erro")

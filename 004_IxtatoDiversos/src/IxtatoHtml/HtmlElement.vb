@@ -70,7 +70,7 @@ Public Class HtmlElement
         Return "<div style=""page-break-after: always""></div>" & htmlCrLf()
     End Function
     Public Shared Function HtmlMetaCharSet() As String
-        Return "<meta http-equiv=""Content-Type ""content=""text/html; charset=utf-8"">" & htmlCrLf()
+        Return "<meta http-equiv=""Content-Type"" content=""text/html; charset=utf-8"">" & htmlCrLf()
     End Function
 
     Public Shared Function HtmlTextTemFont(ByRef htmlText As HtmlElement) As Boolean

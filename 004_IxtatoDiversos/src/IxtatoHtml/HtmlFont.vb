@@ -77,10 +77,10 @@ Public Class HtmlFont
     End Function
     Friend Shared Function fontBlockEnd(ByRef htmlFont As HtmlFont) As String
         Dim RetVal As String = String.Empty
-        If htmlFont.FonteBold Then RetVal &= "</b>"
-        If htmlFont.FonteItalic Then RetVal &= "</i>"
-        If htmlFont.FonteStrike Then RetVal &= "</s>"
         If htmlFont.FonteUnderLined Then RetVal &= "</u>"
+        If htmlFont.FonteStrike Then RetVal &= "</s>"
+        If htmlFont.FonteItalic Then RetVal &= "</i>"
+        If htmlFont.FonteBold Then RetVal &= "</b>"
         RetVal &= "</Font>" & HtmlElement.htmlCrLf()
         Return RetVal
     End Function
@@ -135,6 +135,7 @@ Public Class HtmlFont
     End Property
 
     Private _myHtmlFontPRE As HtmlFontPRE = HtmlFontPRE.CourNw_A4_Prtt_Sze1_BldN_ItcN_UndN_StkN_176x130
+    Private _temHtmlFontPRE As Boolean = False
 
     Public Property MinhaFontPRE() As HtmlFontPRE
         Get
@@ -142,11 +143,12 @@ Public Class HtmlFont
         End Get
         Private Set(ByVal value As HtmlFontPRE)
             _myHtmlFontPRE = value
+            _temHtmlFontPRE = True
         End Set
     End Property
     Public ReadOnly Property TemHtmlFontPRE() As Boolean
         Get
-            Return CBool(_myHtmlFontPRE)
+            Return _temHtmlFontPRE
         End Get
     End Property
 
