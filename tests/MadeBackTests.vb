@@ -77,6 +77,9 @@ Public Class MadeBackTests
         Assert.Equal("dados para o servidor", File.ReadAllText(Path.Combine(pasta, "baixado.xlt")))
         Assert.Contains("ftpUpLoad " & Path.Combine(pasta, "origem.xlt"), Log())
         Assert.Contains("ftpDownload " & Path.Combine(pasta, "baixado.xlt"), Log())
+        Using leitor As StreamReader = Global.MadeBack.MadeFTP.ListarPasta(servidor, usuario, senha, "/")
+            Assert.Contains(nome.Substring(1), leitor.ReadToEnd())
+        End Using
 
         MadeBack("ftpUpLoad", servidor, usuario, "errada", Path.Combine(pasta, "origem.xlt"), nome & "2")
         Assert.Contains("ftpUpLoad-Falha", Log())

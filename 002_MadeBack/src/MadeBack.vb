@@ -303,7 +303,7 @@ Module MadeBack
         If listaValores.Length > 0 Then
             Dim posAnteroir As Integer = 0
             Dim posAtual As Integer = 0
-            For i As Integer = 1 To listaValores.Length
+            For i As Integer = 1 To listaValores.Length + 1
                 posAtual = InStr(posAnteroir + 1, listaValores, ";")
                 If posAtual = 0 Then
                     If posAnteroir = 0 Then

@@ -9,6 +9,8 @@ Public Class MadeFTP
 
     Public Shared Function FileUpload(serverFTP As String, userFTP As String, senhaFTP As String, caminhoOrigem As String, caminhoDestino As String, Dialogar As Boolean) As Boolean
         Dim retorno As Boolean = False
+        Dim fs As FileStream = Nothing
+        Dim requestStream As Stream = Nothing
         Try
             If Dialogar Then
                 Console.WriteLine("Tentando efetuar UpLoad ...")
@@ -19,19 +21,22 @@ Public Class MadeFTP
             request.KeepAlive = True
             request.UseBinary = True
             request.Method = WebRequestMethods.Ftp.UploadFile
-            Dim fs As FileStream = File.OpenRead(caminhoOrigem)
+            fs = File.OpenRead(caminhoOrigem)
             ' The whole source file is held in memory. A zero-byte file gives an empty array,
             ' since fs.Length - 1 is -1. A size beyond Integer range makes CInt throw, which ends
             ' as False.
             Dim buffer(CInt(fs.Length - 1)) As Byte
             fs.Read(buffer, 0, buffer.Length)
             fs.Close()
-            Dim requestStream As Stream = request.GetRequestStream()
+            requestStream = request.GetRequestStream()
             requestStream.Write(buffer, 0, buffer.Length)
             requestStream.Close()
             retorno = True
         Catch ex As Exception
         Finally
+            ' The file and the request stream are closed on a failure too.
+            If Not IsNothing(fs) Then fs.Close()
+            If Not IsNothing(requestStream) Then requestStream.Close()
             If Dialogar Then
                 If retorno Then
                     Console.WriteLine("UpLoad efetuado com sucesso!")
@@ -96,9 +101,8 @@ Public Class MadeFTP
         Dim request As FtpWebRequest = CType(WebRequest.Create("ftp://" & serverFTP & pastaFTP), FtpWebRequest)
         request.Credentials = New NetworkCredential(userFTP, senhaFTP)
         request.Method = WebRequestMethods.Ftp.ListDirectory
+        ' The caller reads the listing and closes the reader.
         Dim reader As New StreamReader(request.GetResponse().GetResponseStream())
-        reader.Close()
-        reader = Nothing
         Return reader
     End Function
 

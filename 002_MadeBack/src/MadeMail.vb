@@ -16,8 +16,8 @@ Public Class MadeMail
         Dim Ok As Boolean = False
 
         destinos = String.Empty
-        Dim Mensagem As MailMessage
-        Dim client As SmtpClient
+        Dim Mensagem As MailMessage = Nothing
+        Dim client As SmtpClient = Nothing
 
         ' An empty list is only reported; the send below still runs, and any exception it raises
         ' makes the call return False.
@@ -79,6 +79,9 @@ Public Class MadeMail
                 Console.WriteLine(ex.Message)
             End If
         Finally
+            ' The message with its attachments' files, and the client, are released either way.
+            If Not IsNothing(Mensagem) Then Mensagem.Dispose()
+            If Not IsNothing(client) Then client.Dispose()
             If Dialogar Then
                 If resp Then
                     Console.WriteLine("email enviado com sucesso!")

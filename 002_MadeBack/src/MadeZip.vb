@@ -10,9 +10,15 @@ Public Class MadeZip
         Dim resp As Boolean = False
         If File.Exists(arquivoOrigem) Then
             ' destinationfile reads the source and sourcefile writes the output; errors opening
-            ' either are outside the Try and reach the caller.
+            ' either are outside the Try and reach the caller, the source closed.
             Dim destinationfile As FileStream = New System.IO.FileStream(arquivoOrigem, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            Dim sourcefile As FileStream = New System.IO.FileStream(arquivoDestino, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+            Dim sourcefile As FileStream
+            Try
+                sourcefile = New System.IO.FileStream(arquivoDestino, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+            Catch
+                destinationfile.Close()
+                Throw
+            End Try
 
             ' leaveOpen is True, so closing the gzip stream does not close destinationfile; the
             ' Finally closes both.
@@ -53,7 +59,14 @@ Public Class MadeZip
 
             If Not File.Exists(arquivoDestino) Then
                 Dim destinationfile As FileStream = New System.IO.FileStream(arquivoOrigem, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                Dim sourcefile As FileStream = New System.IO.FileStream(arquivoDestino, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                Dim sourcefile As FileStream
+                Try
+                    sourcefile = New System.IO.FileStream(arquivoDestino, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                Catch
+                    ' The source is closed before the error reaches the caller.
+                    destinationfile.Close()
+                    Throw
+                End Try
 
                 Dim compressionStream As GZipStream = New GZipStream(sourcefile, CompressionMode.Compress, True)
                 Try
