@@ -157,6 +157,60 @@ Public Class RomaneioTests
     End Sub
 
     <Fact>
+    Public Sub Abrir_msrom_deixa_fora_a_pilha_recusada_com_suas_unidades()
+        Dim rom As New Romaneio
+        Pilha(rom, "PCT1", GC.Metros_Cubicos)
+        rom.lstPILHAS(0).AddCumMadUND(10, 2.5, 30, 4, 1, "PCT1", "")
+        Pilha(rom, "PCT2", GC.Metros_Cubicos)
+        rom.lstPILHAS(1).AddCumMadUND(3, 5, 6, 2.5, 2, "PCT2", "")
+        Dim doc As Xml.XmlDocument = rom.MyXmlDocument
+        Dim arquivo As String = Path.Combine(pasta, "bom.msrom")
+        doc.Save(arquivo)
+        Assert.True(Romaneio.XmlDoc_Abrir(New Romaneio, arquivo).MyReturnIsSucess)
+
+        CType(doc.SelectSingleNode("//Pilha"), Xml.XmlElement).SetAttribute("Pilha_Grandeza_Entrada_ESP", "9")
+        arquivo = Path.Combine(pasta, "ruim.msrom")
+        doc.Save(arquivo)
+        Dim aberto As New Romaneio
+        Dim r As FunctionReg = Romaneio.XmlDoc_Abrir(aberto, arquivo)
+        Assert.False(r.MyReturnIsSucess)
+        Assert.Contains("Espessura.Grandeza inválida", r.MyComment)
+        Dim p As PilhaMad = Assert.Single(aberto.lstPILHAS)
+        Assert.Equal("PCT2", p.FixoNumeroPacote)
+        Assert.Equal("PCT2", p.lstPCs.Single().NumeroPacote)
+    End Sub
+
+    <Fact>
+    Public Sub Unidade_pela_pilha_tem_o_codigo_do_item_e_edicao_validada()
+        Using frm As frmRomaneio = NovoRomaneio(Path.Combine(pasta, "SemBanco.mdb"))
+            frm.MyRom.MyERPdef.FieldCodItemSize = 6
+            frm.cboGrndzENT_Esp.SelectedIndex = 1
+            frm.cboGrndzENT_Lrg.SelectedIndex = 1
+            frm.cboGrndzENT_Cmp.SelectedIndex = 2
+            frm.cboGrndzSAD_Volume.SelectedIndex = 2
+            frm.btnNewPilha.PerformClick()
+            Dim p As PilhaMad = Assert.Single(frm.MyRom.lstPILHAS)
+            Dim tela As GroupBox = CType(p.objInterFace, formPilha).grpPilha
+            Dim campos As List(Of TextBox) = tela.Controls.OfType(Of TextBox).ToList()
+            Dim botao = Function(texto As String) tela.Controls.OfType(Of Button).Single(Function(b) b.Text = texto)
+            campos(0).Text = "11"
+            campos(1).Text = "2,5"
+            campos(2).Text = "30"
+            campos(3).Text = "4"
+            campos(4).Text = "10"
+            campos(5).Text = "1"
+            botao("Adicionar").PerformClick()
+            Assert.Equal("000011", p.lstPCs.Single().ERP_CodItem)
+
+            tela.Controls.OfType(Of ListBox).Single().SelectedIndex = 1
+            botao("Editar.Linha").PerformClick()
+            campos(1).Text = String.Empty
+            Assert.Single(Mensagens(Sub() botao("Gravar.UND").PerformClick()))
+            Assert.Equal(2.5, p.lstPCs.Single().ValorEsp)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Salvar_com_o_arquivo_sumido_pergunta_por_outro_caminho()
         Using frm As frmRomaneio = NovoRomaneio(String.Empty)
             Dim sumido As String = Path.Combine(pasta, "sumido.msrom")

@@ -165,8 +165,8 @@ Public Class ERP_Auxilair
 
                     _MyCMM = New OleDb.OleDbCommand(SQLstring, _MyCNN)
                 Case enumOleDb_ODBC.ODBC
-                    If TipoERP = ERPsIxtaTo.Gerentao Then
-                        ConnString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & sConnString_CaminhoDB & ";Jet OLEDB:Database Password=;"
+                    If TipoERP = ERPsIxtaTo.ERPratico Then
+                        ConnString = "Driver={Microsoft Access Driver (*.mdb, *.accdb)};Dbq=" & sConnString_CaminhoDB & ";Pwd=;"
                     End If
 
                     _MyCNN = New Odbc.OdbcConnection(ConnString)

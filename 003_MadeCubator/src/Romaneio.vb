@@ -384,7 +384,8 @@ EXIT_Function:
     ''' <summary>
     ''' Fills meuRom from a saved manifest. Load raises an exception for a missing file or malformed
     ''' XML before anything in meuRom changes. XmlResolver is set to Nothing so DTDs and external
-    ''' entities referenced by the file are not fetched.
+    ''' entities referenced by the file are not fetched. Returns Sucesso when every pile and unit
+    ''' of the file was added; otherwise MyComment holds the message of each one refused.
     ''' </summary>
     Protected Friend Shared Function XmlDoc_Abrir(ByRef meuRom As Romaneio, caminhoArqXML As String) As FunctionReg
         Dim r As New FunctionReg
@@ -424,7 +425,7 @@ EXIT_Function:
                 ' Attribute text is converted implicitly to the unit enums, Double and Integer at
                 ' this call. Text that is not a number raises InvalidCastException and leaves the
                 ' manifest partly loaded.
-                meuRom.AddNovaPlhaMad(AttribValueGet(emplE, NmAttPLH_FixoEspecie),
+                Dim rPilha As FunctionReg = meuRom.AddNovaPlhaMad(AttribValueGet(emplE, NmAttPLH_FixoEspecie),
                                       AttribValueGet(emplE, NmAttPLH_GrandzEntrdESP),
                                       AttribValueGet(emplE, NmAttPLH_GrandzEntrdLRG),
                                       AttribValueGet(emplE, NmAttPLH_GrandzEntrdCMP),
@@ -437,8 +438,13 @@ EXIT_Function:
                                       AttribValueGet(emplE, NmAttPLH_FixoPcP),
                                       AttribValueGet(emplE, NmAttPLH_FixoNmP),
                                       AttribValueGet(emplE, NmAttPLH_ERP_CodItem))
+                ' A refused pile is left out with its units, which belong to no other pile.
+                If Not rPilha.MyReturnIsSucess Then
+                    r.MyComment &= rPilha.MyComment & vbNewLine
+                    Continue For
+                End If
                 For Each emlUnd As XmlNode In emplE.SelectNodes(NmPlnUndNode)
-                    meuRom.lstPILHAS.Last.AddCumMadUND(
+                    Dim rUnd As FunctionReg = meuRom.lstPILHAS.Last.AddCumMadUND(
                              AttribValueGet(emlUnd, NmAttPlnUND_Qnt),
                              AttribValueGet(emlUnd, NmAttPlnUND_ESP),
                              AttribValueGet(emlUnd, NmAttPlnUND_Lrg),
@@ -446,9 +452,11 @@ EXIT_Function:
                              AttribValueGet(emlUnd, NmAttPlnUND_PcP),
                                       AttribValueGet(emlUnd, NmAttPlnUND_NmP),
                                       AttribValueGet(emlUnd, NmAttPlnUND_ERP_CodItem))
+                    If Not rUnd.MyReturnIsSucess Then r.MyComment &= rUnd.MyComment & vbNewLine
                 Next
             Next
         End With
+        If r.MyComment = String.Empty Then r.MyReturn = FunctionReg.RETs.Sucesso
         Return r
     End Function
     Private Shared Sub ReDoMyXmlDOC(ByRef meuRom As Romaneio)

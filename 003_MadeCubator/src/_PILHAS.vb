@@ -315,7 +315,6 @@ Public Class PilhaMad
         ' notifies nobody.
         If fnReg.MyReturnIsSucess Then
             RaiseEvent_ListaUnidadesDaPilhasMudou()
-            MyRom.RaiseEvent_ListaUndAlgumaPilhaMudou()
         End If
 
         Return fnReg

@@ -227,6 +227,8 @@ Public Class formPilha
             If Not myFunctReg.MyReturnIsSucess Then
                 .Visible = True
                 lblERP_Item.Visible = .Visible
+                ' A drop-down list shows no text outside its items, so the combo takes free text.
+                .DropDownStyle = ComboBoxStyle.DropDown
                 .Text = myFunctReg.MyComment
             Else
                 With .Items
@@ -335,10 +337,10 @@ Public Class formPilha
         Select Case MyCubMadPilha.MyRom.MyERPdef.TipoERP
             Case ERP_Auxilair.ERPsIxtaTo.Gerentao
                 With MyCubMadPilha.MyRom.MyERPdef
-                    txtERP_Item.Text = chrEsq(txtERP_Item.Text, .FieldCodClienteSize, "0")
+                    txtERP_Item.Text = chrEsq(txtERP_Item.Text, .FieldCodItemSize, "0")
                 End With
             Case ERP_Auxilair.ERPsIxtaTo.ERPratico
-                txtERP_Item.Text = chrEsq(txtERP_Item.Text, MyCubMadPilha.MyRom.MyERPdef.FieldCodClienteSize, "").Trim
+                txtERP_Item.Text = chrEsq(txtERP_Item.Text, MyCubMadPilha.MyRom.MyERPdef.FieldCodItemSize, "").Trim
         End Select
 
 
@@ -485,10 +487,12 @@ Public Class formPilha
                         ' the lists cannot change. The Add button turns into Cancel.
                         .Edt_Und_EnablingContros(False)
 
-                    ' The unit is overwritten from the fields and the buttons return to their
-                    ' normal state. The list and totals are then rebuilt, and the pilha raises
-                    ' its change event so the rest of the screen can update.
+                    ' The fields pass the checks of a new unit, then the unit is overwritten from
+                    ' them and the buttons return to their normal state. The list and totals are
+                    ' then rebuilt, and the pilha raises its change event so the rest of the
+                    ' screen can update.
                     Case .sbtnEdtUND_Text_EdtFinsh
+                        If Not ValidarNovaUnd.MyReturnIsSucess Then Exit Select
                         With .MyCubMadPilha
                             .lstPCs.Item(iIdxMadUND_Alvo).ValorEsp = txtESP.Text
                             .lstPCs.Item(iIdxMadUND_Alvo).ValorLrg = txtLRG.Text

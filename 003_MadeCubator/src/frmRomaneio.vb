@@ -197,6 +197,7 @@ Public Class frmRomaneio
         If Not frPopular.MyReturnIsSucess Then
             Me.cboERP_Cliente.Visible = True
             Me.lblERP_Cliente.Visible = Me.cboERP_Cliente.Visible
+            Me.cboERP_Cliente.DropDownStyle = ComboBoxStyle.DropDown
             Me.cboERP_Cliente.Text = frPopular.MyComment
         Else
             With Me.cboERP_Cliente.Items
@@ -222,6 +223,7 @@ Public Class frmRomaneio
         If Not frPopular.MyReturnIsSucess Then
             Me.cboENT_CodItem.Visible = True
             Me.lblENT_CodItem.Visible = Me.cboENT_CodItem.Visible
+            Me.cboENT_CodItem.DropDownStyle = ComboBoxStyle.DropDown
             Me.cboENT_CodItem.Text = frPopular.MyComment
         Else
             With Me.cboENT_CodItem.Items
