@@ -78,6 +78,27 @@ Public Class NFeTests
     End Sub
 
     <Fact>
+    Public Sub Xml01_descricoes_com_texto_e_CST_ICMS_90_tem_seus_grupos()
+        Dim doc As XmlDocument = Produzir("UPDATE tblItem SET N11_OrigemMercadoria = '2 – Estrangeira – Adquirida no mercado interno'",
+                                          "UPDATE tblCmpVndItem SET N13_modBC_ModalidadeBcICMS = '1 - Pauta (Valor)' WHERE Codigo = '1'",
+                                          "UPDATE tblCmpVndItem SET N12_CST_TributacaoICMS = '90' WHERE Codigo = '2'")
+        Assert.Equal("2", Valor(doc, "//det[@nItem='1']/imposto/ICMS/ICMS00/orig"))
+        Assert.Equal("1", Valor(doc, "//det[@nItem='1']/imposto/ICMS/ICMS00/modBC"))
+        Assert.Equal("90", Valor(doc, "//det[@nItem='2']/imposto/ICMS/ICMS90/CST"))
+    End Sub
+
+    <Fact>
+    Public Sub Xml01_CST_ICMS_41_e_PIS_e_COFINS_outras_operacoes_tem_seus_grupos()
+        Dim doc As XmlDocument = Produzir("UPDATE tblCmpVndItem SET Q06_CodSituacaoTributPIS = '99', S06_CodSituacaoTributCOFINS = '99' WHERE Codigo = '1'",
+                                          "UPDATE tblCmpVndItem SET N12_CST_TributacaoICMS = '41' WHERE Codigo = '2'")
+        Assert.Equal("41", Valor(doc, "//det[@nItem='2']/imposto/ICMS/ICMS40/CST"))
+        Assert.Equal("3750.00", Valor(doc, "//det[@nItem='1']/imposto/PIS/PISOutr/vBC"))
+        Assert.Equal("1.65", Valor(doc, "//det[@nItem='1']/imposto/PIS/PISOutr/pPIS"))
+        Assert.Equal("3750.00", Valor(doc, "//det[@nItem='1']/imposto/COFINS/COFINSOutr/vBC"))
+        Assert.Equal("7.60", Valor(doc, "//det[@nItem='1']/imposto/COFINS/COFINSOutr/pCOFINS"))
+    End Sub
+
+    <Fact>
     Public Sub Xml01_ICMS_ST_entra_no_vNF()
         Dim doc As XmlDocument = Produzir("UPDATE tblCmpVndItem SET N12_CST_TributacaoICMS = '10', N15_ValorBaseCalculoICMS = '900', N16_pICMS_AliquotaICMS = '17', N17_ValorICMS = '153', N21_vBCST = '1000', N23_vICMSST = '50' WHERE Codigo = '2'")
         Assert.Equal("50.00", Valor(doc, "//det[@nItem='2']/imposto/ICMS/ICMS10/vICMSST"))

@@ -34,6 +34,16 @@ Public Class TransmissaoTests
     End Sub
 
     <Fact>
+    Public Sub Xml05_NFe_de_producao_e_consultada_em_producao()
+        CriarCertificado(pasta)
+        Dim nfe As NFeIxtato = NovaNFe(pasta, "UPDATE tblCmpVnd SET B24_tpAmbiente = '1=Produção'")
+        Assert.True(NFeIxtato.Xml01_ProduzirGnt24(nfe, nfe.Gnt24CmpVnd))
+        Assert.Equal("Sucesso", NFeIxtato.Xml02_Assinar(nfe))
+        Assert.Equal("Sucesso", NFeIxtato.Xml04_Transmitir(nfe))
+        Assert.Equal("Sucesso", NFeIxtato.Xml05_ConsultarRecibo(nfe))
+    End Sub
+
+    <Fact>
     Public Sub Xml05_recibo_desconhecido_e_rejeitado()
         Dim nfe As NFeIxtato = NFeAssinada(pasta)
         nfe.strReciboTransmissaoEnvelopeNumeroRecibo = "150000000000000"

@@ -15,7 +15,7 @@ Partial Public Class NFeIxtato
         Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig = Nothing
 
         ' An empty input falls through to Case Else and throws.
-        Select Case Left(clnN11_orig_OrigemMercadoria, 2)
+        Select Case Left(clnN11_orig_OrigemMercadoria, 1)
 
             Case Left("0 - Nacional", 1)
                 Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._0
@@ -59,7 +59,7 @@ Partial Public Class NFeIxtato
 
         Parser_Gnt24_N13_modBC_ModalidadeBcICMS_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS00ModBC = Nothing
 
-        Select Case Left(clnN13_modBC_ModalidadeBcICMS, 2)
+        Select Case Left(clnN13_modBC_ModalidadeBcICMS, 1)
 
             Case Left("0 - Margem Valor Agregado (%)", 1)
                 Parser_Gnt24_N13_modBC_ModalidadeBcICMS_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS00ModBC = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS00ModBC._0

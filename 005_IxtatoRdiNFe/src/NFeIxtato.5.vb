@@ -488,6 +488,14 @@ Partial Public Class NFeIxtato
 
                     '41   Não tributada
                     '50   Suspensão
+                    icms.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS40()
+                    With CType(icms.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS40)
+
+                        .orig = Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
+
+                        .CST = If(CST_Valor = Left("41 - Não tributada", 2), RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS40CST._41, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS40CST._50)
+
+                    End With
 
                 ElseIf CST_Valor = Left("51 - Diferimento", 2) Then
 
@@ -561,12 +569,12 @@ Partial Public Class NFeIxtato
                 ElseIf CST_Valor = Left("90 - Outros Assim, conforme o código de tributação do ICMS aplicável para a situação", 2) Then
 
                     '90   Outros
-                    icms.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS60()
-                    With CType(icms.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS60)
+                    icms.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS90()
+                    With CType(icms.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS90)
 
                         .orig = Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
 
-                        .CST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS60CST._60
+                        .CST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS90CST._90
                     End With
                 Else
                     ' The missing CST is logged and the loop goes on. icms keeps no Item, and the
@@ -686,6 +694,11 @@ Partial Public Class NFeIxtato
                         '99   Outras Operações   
                         .CST = Parser_Gnt24_Q06_to_SchemaXML310_TNFeInfNFeDetImpostoPISPISOutrCST(GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.Q06_CodSituacaoTributPIS, IndexItem))
 
+                        ' The base and the rate of the item, tagged by position as in COFINSOutr.
+                        .Items = New String() {Ixtato.Diversos.Metodos.FormatNFeMoeda(GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.Q07_ValorBaseCalculoPIS, IndexItem)),
+                                               Ixtato.Diversos.Metodos.FormatNFeNumero(GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.Q08_pPIS_AlicotaPIS, IndexItem), intCasasDecimalPercentual, True)}
+                        .ItemsElementName = New RDI.NFe2.SchemaXML310.ItemsChoiceType1() {RDI.NFe2.SchemaXML310.ItemsChoiceType1.vBC, RDI.NFe2.SchemaXML310.ItemsChoiceType1.pPIS}
+
                         .vPIS = Ixtato.Diversos.Metodos.FormatNFeMoeda(GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.Q09_ValorPIS, IndexItem))
 
                         TotalValorPIS_str = GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.Q09_ValorPIS, IndexItem)
@@ -765,10 +778,11 @@ Partial Public Class NFeIxtato
                         .CST = Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSOutrCST(CST_Valor_CONFINS)
                         '99   Outras Operações   TNFeInfNFeDetImpostoCOFINSCOFINSOutr
 
-                        .Items = New String() {CStr(2)}
+                        .Items = New String() {Ixtato.Diversos.Metodos.FormatNFeMoeda(GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.S07_ValorBaseCalculoCOFINS, IndexItem)),
+                                               Ixtato.Diversos.Metodos.FormatNFeNumero(GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.S08_pCOFINS_AlicotaCOFINS, IndexItem), intCasasDecimalPercentual, True)}
                         ' Items and ItemsElementName are paired by position and must keep the same
-                        ' length. Here the single entry is "2", tagged pCOFINS.
-                        .ItemsElementName = New RDI.NFe2.SchemaXML310.ItemsChoiceType3() {RDI.NFe2.SchemaXML310.ItemsChoiceType3.pCOFINS}
+                        ' length. Here the item's base is tagged vBC and its rate pCOFINS.
+                        .ItemsElementName = New RDI.NFe2.SchemaXML310.ItemsChoiceType3() {RDI.NFe2.SchemaXML310.ItemsChoiceType3.vBC, RDI.NFe2.SchemaXML310.ItemsChoiceType3.pCOFINS}
 
                         .vCOFINS = Ixtato.Diversos.Metodos.FormatNFeMoeda(GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.S11_ValorCOFINS, IndexItem))
 
@@ -851,7 +865,7 @@ Partial Public Class NFeIxtato
                 .Items(0) = New RDI.NFe2.SchemaXML310.TVeiculo
 
                 CType(.Items(0), RDI.NFe2.SchemaXML310.TVeiculo).placa = GntCmpVnd.VlCln_Tra(EJCmpVnd.NmCln_Tra.Placa)
-                CType(.Items(0), RDI.NFe2.SchemaXML310.TVeiculo).UF = StrSiglaUF_to_IbgeCod(GntCmpVnd.VlCln_Tra(EJCmpVnd.NmCln_Tra.X20_UF_PlacaCavalo))
+                CType(.Items(0), RDI.NFe2.SchemaXML310.TVeiculo).UF = StrSiglaUF_to_SchemaXML_TUf(GntCmpVnd.VlCln_Tra(EJCmpVnd.NmCln_Tra.X20_UF_PlacaCavalo))
 
                 ' RNTC is written only when longer than one character, so an empty or
                 ' single-character value is skipped.

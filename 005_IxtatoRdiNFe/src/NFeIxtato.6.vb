@@ -330,7 +330,8 @@ ToURL:
 
             With tcr
                 .nRec = MsNFe.strReciboTransmissaoEnvelopeNumeroRecibo
-                .tpAmb = TAmb.Item2
+                ' The query names the environment the NF-e was sent in.
+                .tpAmb = MsNFe.TNFe.infNFe.ide.tpAmb
                 .versao = "3.10"
             End With
 

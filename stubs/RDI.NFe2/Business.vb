@@ -109,7 +109,7 @@ Namespace Business
         ''' Queries a receipt (consReciNFe); returns the answer (retConsReciNFe).
         ''' </summary>
         Public Function RetAutorizacaoNFCe3ST(xmlConsulta As String) As String
-            Return Sefaz.ConsultarRecibo(xmlConsulta, _ufIBGE)
+            Return Sefaz.ConsultarRecibo(xmlConsulta, Ambiente, _ufIBGE)
         End Function
 
     End Class

@@ -35,36 +35,36 @@ Namespace SchemaXML
     End Enum
 
     ''' <summary>
-    ''' States in the order of their IBGE codes, as TCodUfIBGE.
+    ''' States in the layout's order, by their abbreviations, unlike TCodUfIBGE.
     ''' </summary>
     Public Enum TUf
-        RO
         AC
-        AM
-        RR
-        PA
-        AP
-        [TO]
-        MA
-        PI
-        CE
-        RN
-        PB
-        PE
         AL
-        SE
+        AM
+        AP
         BA
-        MG
+        CE
+        DF
         ES
-        RJ
-        SP
-        PR
-        SC
-        RS
+        GO
+        MA
+        MG
         MS
         MT
-        GO
-        DF
+        PA
+        PB
+        PE
+        PI
+        PR
+        RJ
+        RN
+        RO
+        RR
+        RS
+        SC
+        SE
+        SP
+        [TO]
     End Enum
 
     Public Enum TUfEmi

@@ -159,6 +159,7 @@ Namespace SchemaXML310
          XmlElement("ICMS51", GetType(TNFeInfNFeDetImpostoICMSICMS51)),
          XmlElement("ICMS60", GetType(TNFeInfNFeDetImpostoICMSICMS60)),
          XmlElement("ICMS70", GetType(TNFeInfNFeDetImpostoICMSICMS70)),
+         XmlElement("ICMS90", GetType(TNFeInfNFeDetImpostoICMSICMS90)),
          XmlElement("ICMSSN101", GetType(TNFeInfNFeDetImpostoICMSICMSSN101))>
         Public Item As Object
     End Class
@@ -247,6 +248,12 @@ Namespace SchemaXML310
     End Class
 
     <XmlType([Namespace]:=NS)>
+    Public Class TNFeInfNFeDetImpostoICMSICMS90
+        Public orig As Torig
+        Public CST As TNFeInfNFeDetImpostoICMSICMS90CST
+    End Class
+
+    <XmlType([Namespace]:=NS)>
     Public Class TNFeInfNFeDetImpostoICMSICMSSN101
         Public orig As Torig
         Public CSOSN As TNFeInfNFeDetImpostoICMSICMSSN101CSOSN
@@ -299,6 +306,9 @@ Namespace SchemaXML310
     <XmlType([Namespace]:=NS)>
     Public Class TNFeInfNFeDetImpostoPISPISOutr
         Public CST As TNFeInfNFeDetImpostoPISPISOutrCST
+        <XmlElement("vBC", GetType(String)), XmlElement("pPIS", GetType(String)), XmlChoiceIdentifier("ItemsElementName")>
+        Public Items As String()
+        <XmlIgnore()> Public ItemsElementName As ItemsChoiceType1()
         Public vPIS As String
     End Class
 
@@ -333,14 +343,21 @@ Namespace SchemaXML310
     End Class
 
     <XmlType(IncludeInSchema:=False)>
+    Public Enum ItemsChoiceType1
+        vBC
+        pPIS
+    End Enum
+
+    <XmlType(IncludeInSchema:=False)>
     Public Enum ItemsChoiceType3
+        vBC
         pCOFINS
     End Enum
 
     <XmlType([Namespace]:=NS)>
     Public Class TNFeInfNFeDetImpostoCOFINSCOFINSOutr
         Public CST As TNFeInfNFeDetImpostoCOFINSCOFINSOutrCST
-        <XmlElement("pCOFINS", GetType(String)), XmlChoiceIdentifier("ItemsElementName")>
+        <XmlElement("vBC", GetType(String)), XmlElement("pCOFINS", GetType(String)), XmlChoiceIdentifier("ItemsElementName")>
         Public Items As String()
         <XmlIgnore()> Public ItemsElementName As ItemsChoiceType3()
         Public vCOFINS As String
@@ -611,6 +628,8 @@ Namespace SchemaXML310
 
     Public Enum TNFeInfNFeDetImpostoICMSICMS40CST
         <XmlEnum("40")> _40
+        <XmlEnum("41")> _41
+        <XmlEnum("50")> _50
     End Enum
 
     Public Enum TNFeInfNFeDetImpostoICMSICMS51CST
@@ -623,6 +642,10 @@ Namespace SchemaXML310
 
     Public Enum TNFeInfNFeDetImpostoICMSICMS70CST
         <XmlEnum("70")> _70
+    End Enum
+
+    Public Enum TNFeInfNFeDetImpostoICMSICMS90CST
+        <XmlEnum("90")> _90
     End Enum
 
     Public Enum TNFeInfNFeDetImpostoICMSICMSSN101CSOSN

@@ -64,13 +64,16 @@ Namespace Business
         End Function
 
         ''' <summary>
-        ''' Answers a receipt query (consReciNFe): 104 with one protNFe per NF-e of the lot, or 106
-        ''' for an unknown receipt.
+        ''' Answers a receipt query (consReciNFe): 104 with one protNFe per NF-e of the lot, 106 for
+        ''' an unknown receipt, or 252 when the query's environment is not the service's.
         ''' </summary>
-        Public Shared Function ConsultarRecibo(xmlConsulta As String, uf As String) As String
+        Public Shared Function ConsultarRecibo(xmlConsulta As String, tpAmb As TAmb, uf As String) As String
             Dim consulta As TConsReciNFe = CType(XMLUtils.CarregaXML_STR(xmlConsulta, VersaoXML.v_NT2013_005, "TConsReciNFe"), TConsReciNFe)
             Dim ret As New TRetConsReciNFe With {.versao = "3.10", .tpAmb = consulta.tpAmb, .verAplic = VerAplic, .nRec = consulta.nRec, .cUF = CodigoUF(uf), .dhRecbto = Agora()}
-            If consulta.nRec IsNot Nothing AndAlso lotes.ContainsKey(consulta.nRec) Then
+            If consulta.tpAmb <> tpAmb Then
+                ret.cStat = "252"
+                ret.xMotivo = "Rejeição: Ambiente informado diverge do Ambiente de recebimento"
+            ElseIf consulta.nRec IsNot Nothing AndAlso lotes.ContainsKey(consulta.nRec) Then
                 ret.cStat = "104"
                 ret.xMotivo = "Lote processado"
                 ret.protNFe = lotes(consulta.nRec).ToArray()
