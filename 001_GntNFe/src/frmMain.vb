@@ -166,9 +166,9 @@ Public Class frmMain
             Dim iPosIni As Integer = 0
             Dim inPos As Integer = 0
 
-            ' Each pass consumes at least one character, so Length passes always reach the last
-            ' item.
-            For x = 1 To listaValores.Length
+            ' Each pass takes one item, and there is at most one item more than characters (";"
+            ' alone gives two empty items), so Length + 1 passes always reach the last item.
+            For x = 1 To listaValores.Length + 1
 
                 inPos = InStr(iPosIni + 1, listaValores, ";")
 
