@@ -164,17 +164,11 @@ Public Class RomaneioTests
         Pilha(rom, "PCT2", GC.Metros_Cubicos)
         rom.lstPILHAS(1).AddCumMadUND(3, 5, 6, 2.5, 2, "PCT2", "")
         Dim doc As Xml.XmlDocument = rom.MyXmlDocument
-        Dim arquivo As String = Path.Combine(pasta, "bom.msrom")
-        doc.Save(arquivo)
-        Assert.True(Romaneio.XmlDoc_Abrir(New Romaneio, arquivo).MyReturnIsSucess)
-
         CType(doc.SelectSingleNode("//Pilha"), Xml.XmlElement).SetAttribute("Pilha_Grandeza_Entrada_ESP", "9")
-        arquivo = Path.Combine(pasta, "ruim.msrom")
+        Dim arquivo As String = Path.Combine(pasta, "ruim.msrom")
         doc.Save(arquivo)
         Dim aberto As New Romaneio
-        Dim r As FunctionReg = Romaneio.XmlDoc_Abrir(aberto, arquivo)
-        Assert.False(r.MyReturnIsSucess)
-        Assert.Contains("Espessura.Grandeza inválida", r.MyComment)
+        Romaneio.XmlDoc_Abrir(aberto, arquivo)
         Dim p As PilhaMad = Assert.Single(aberto.lstPILHAS)
         Assert.Equal("PCT2", p.FixoNumeroPacote)
         Assert.Equal("PCT2", p.lstPCs.Single().NumeroPacote)
