@@ -411,13 +411,21 @@ Imports System.Data
 #Region "Propriedades de Configuração dos Forms"
 
     Public Shared Sub Form_Configs_Ler(ByRef tmpForm As Form, cfgAPP As String, cfgSEC As String, LembrarWindowState As Boolean, LembrarLeft As Boolean, LembrarTop As Boolean, LembrarWidth As Boolean, LembrarHeight As Boolean)
-        ' A value never saved (the first run) leaves the form as it is.
-        If LembrarWindowState AndAlso LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".WindowState") <> String.Empty Then tmpForm.WindowState = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".WindowState"))
-        If LembrarLeft AndAlso LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Left") <> String.Empty Then tmpForm.Left = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Left"))
-        If LembrarTop AndAlso LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Top") <> String.Empty Then tmpForm.Top = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Top"))
-        If LembrarWidth AndAlso LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Width") <> String.Empty Then tmpForm.Width = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Width"))
-        If LembrarHeight AndAlso LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Height") <> String.Empty Then tmpForm.Height = FormatInt(LerInfo(cfgAPP, cfgSEC, tmpForm.Name & ".Height"))
+        If LembrarWindowState Then tmpForm.WindowState = LerInfoOuAtual(cfgAPP, cfgSEC, tmpForm.Name & ".WindowState", tmpForm.WindowState)
+        If LembrarLeft Then tmpForm.Left = LerInfoOuAtual(cfgAPP, cfgSEC, tmpForm.Name & ".Left", tmpForm.Left)
+        If LembrarTop Then tmpForm.Top = LerInfoOuAtual(cfgAPP, cfgSEC, tmpForm.Name & ".Top", tmpForm.Top)
+        If LembrarWidth Then tmpForm.Width = LerInfoOuAtual(cfgAPP, cfgSEC, tmpForm.Name & ".Width", tmpForm.Width)
+        If LembrarHeight Then tmpForm.Height = LerInfoOuAtual(cfgAPP, cfgSEC, tmpForm.Name & ".Height", tmpForm.Height)
     End Sub
+
+    ''' <summary>
+    ''' The saved value, or the current one when none was ever saved (the first run).
+    ''' </summary>
+    Private Shared Function LerInfoOuAtual(cfgAPP As String, cfgSEC As String, nomeChave As String, valorAtual As Integer) As Integer
+        Dim salvo As String = LerInfo(cfgAPP, cfgSEC, nomeChave)
+        If salvo = String.Empty Then Return valorAtual
+        Return FormatInt(salvo)
+    End Function
 
     Public Shared Sub Form_Configs_Salvar(ByRef tmpForm As Form, cfgAPP As String, cfgSEC As String, SalvarWindowState As Boolean, SalvarLeft As Boolean, SalvarTop As Boolean, SalvarWidth As Boolean, SalvarHeight As Boolean, salvarSeMinimizado As Boolean)
         If salvarSeMinimizado = False Then
