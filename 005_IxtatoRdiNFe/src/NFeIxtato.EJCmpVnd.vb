@@ -3,7 +3,6 @@ Option Explicit On
 
 Imports System.ComponentModel
 Imports System.Data.OleDb
-Imports RDI.NFe201.Interface.ComObject
 
 Partial Public Class NFeIxtato
 
@@ -157,7 +156,7 @@ Partial Public Class NFeIxtato
         Public Const NFe_N18_modBCST_2_ListaPositiva As String = "2=Lista Positiva (valor);"
         Public Const NFe_N18_modBCST_3_ListaNeutra As String = "3=Lista Neutra (valor);"
         Public Const NFe_N18_modBCST_4_MargemValorAgregado As String = "4=Margem Valor Agregado (%);"
-        Public Const NFe_N18_modBCST_5_Paula As String = "5=Pauta (valor); (v2.0)"
+        Public Const NFe_N18_modBCST_5_Pauta As String = "5=Pauta (valor); (v2.0)"
 
         Public Const NFe_N28_motDesICMS_01 As String = "1=Táxi;"
         Public Const NFe_N28_motDesICMS_02 As String = "2=Deficiente Físico''Revogada a partir da versão 3.01 a possibilidade de usar o motivo"

@@ -6,7 +6,6 @@ Imports System.Xml.Serialization
 
 Imports RDI.NFe2.Business
 
-Imports RDI.NFe201.Interface.ComObject
 Imports System.Runtime.InteropServices
 Imports Microsoft.VisualBasic.FileIO
 
@@ -454,8 +453,6 @@ Partial Public Class NFeIxtato
         End Enum
 
 
-#Region "myEstrutura"
-#End Region
 
         ''' <summary>
         ''' Loads one purchase or sales record and its related rows into the DataSets of
@@ -465,7 +462,7 @@ Partial Public Class NFeIxtato
         ''' </summary>
         Public Overloads Shared Function SetarCmpVndReg(ByVal CodEmpresa As String, ByVal TpCmpVnd As String, ByVal CodCmpVnd As String, ByRef myEstJaCmpVnd As EJCmpVnd) As String
             Dim Ret As String = NFeRET_Sucesso
-            Dim Ret2 As String = String.Empty
+            Dim strSQL As String = String.Empty
 
             ' Leading space is kept because this text is appended to other messages. Example:
             ' company "1", type "V", code "25" give " Registro de CmpVnd :1.V.25".
@@ -483,8 +480,8 @@ Partial Public Class NFeIxtato
             If Ret = NFeRET_Sucesso Then
                 ' The three values bind to the "?" markers by position (Empresa, Tipo, Codigo), so
                 ' their order must match the order of the markers.
-                Ret2 = "Select * From tblCmpVnd Where tblCmpVnd.Empresa = ? And tblCmpVnd.Tipo = ? And tblCmpVnd.Codigo = ?"
-                If Not EJCmpVnd.PopuparDS(Ret2, myEstJaCmpVnd.dsCmpVnd, myEstJaCmpVnd, CodEmpresa, TpCmpVnd, CodCmpVnd) Then
+                strSQL = "Select * From tblCmpVnd Where tblCmpVnd.Empresa = ? And tblCmpVnd.Tipo = ? And tblCmpVnd.Codigo = ?"
+                If Not EJCmpVnd.PopuparDS(strSQL, myEstJaCmpVnd.dsCmpVnd, myEstJaCmpVnd, CodEmpresa, TpCmpVnd, CodCmpVnd) Then
                     Ret = TraceName & " Inválido!"
                 End If
             End If
@@ -495,65 +492,38 @@ Partial Public Class NFeIxtato
             If Ret = NFeRET_Sucesso Then
                 ' Column names come from the enum member names through ToString, so renaming a
                 ' member changes the SQL.
-                Ret2 = "Select * From tblEmpresa Where tblEmpresa." & EJCmpVnd.NmCln_Emp.Codigo.ToString & " = ?"
-#Disable Warning IDE0059 ' Valor atribuído não é usado
-                If Not EJCmpVnd.PopuparDS(Ret2, myEstJaCmpVnd.dsEmp, myEstJaCmpVnd, myEstJaCmpVnd(NmCln_CmpVnd.Empresa)) Then
+                strSQL = "Select * From tblEmpresa Where tblEmpresa." & EJCmpVnd.NmCln_Emp.Codigo.ToString & " = ?"
+                If Not EJCmpVnd.PopuparDS(strSQL, myEstJaCmpVnd.dsEmp, myEstJaCmpVnd, myEstJaCmpVnd(NmCln_CmpVnd.Empresa)) Then
                     ' The message shows the CodEmpresa argument, while the lookup uses the
                     ' record's Empresa field.
                     Ret = "Registro de Empresa :" & CodEmpresa & TraceName & " Inválido!"
                 End If
-#Enable Warning IDE0059 ' Valor atribuído não é usado
             End If
 #End Region ' EMPRESA 
 #Region "CLIENTE"
             If Ret = NFeRET_Sucesso Then
-                Ret2 = "Select * From tblCliente Where tblCliente." & EJCmpVnd.NmCln_Cli.Codigo.ToString & " = ?"
-#Disable Warning IDE0059 ' Valor atribuído não é usado
-                If Not EJCmpVnd.PopuparDS(Ret2, myEstJaCmpVnd.dsCli, myEstJaCmpVnd, myEstJaCmpVnd(NmCln_CmpVnd.Sacado)) Then
+                strSQL = "Select * From tblCliente Where tblCliente." & EJCmpVnd.NmCln_Cli.Codigo.ToString & " = ?"
+                If Not EJCmpVnd.PopuparDS(strSQL, myEstJaCmpVnd.dsCli, myEstJaCmpVnd, myEstJaCmpVnd(NmCln_CmpVnd.Sacado)) Then
                     Ret = "Registro de Forn/Clin :" & myEstJaCmpVnd(NmCln_CmpVnd.Sacado) & TraceName & " Inválido!"
                 End If
-#Enable Warning IDE0059 ' Valor atribuído não é usado
             End If
 #End Region ' CLIENTE 
 #Region "VENDEDOR"
             If Ret = NFeRET_Sucesso Then
-                Ret2 = "Select * From tblVendedor Where tblVendedor." & EJCmpVnd.NmCln_Ven.Codigo.ToString & " = ?"
-#Disable Warning IDE0059 ' Valor atribuído não é usado
-                If Not EJCmpVnd.PopuparDS(Ret2, myEstJaCmpVnd.dsVen, myEstJaCmpVnd, myEstJaCmpVnd(NmCln_CmpVnd.Vendedor)) Then
+                strSQL = "Select * From tblVendedor Where tblVendedor." & EJCmpVnd.NmCln_Ven.Codigo.ToString & " = ?"
+                If Not EJCmpVnd.PopuparDS(strSQL, myEstJaCmpVnd.dsVen, myEstJaCmpVnd, myEstJaCmpVnd(NmCln_CmpVnd.Vendedor)) Then
                     Ret = "Registro de Vendedor :" & myEstJaCmpVnd(NmCln_CmpVnd.Vendedor) & TraceName & " Inválido!"
                 End If
-#Enable Warning IDE0059 ' Valor atribuído não é usado
             End If
 #End Region ' VENDEDOR 
 #Region "dsCrg"
             If Ret = NFeRET_Sucesso Then
-                Ret2 = "Select * From tblCarga"
+                strSQL = "Select * From tblCarga"
                 ' A cargo is found by company and cargo code together, not by code alone.
-                Ret2 &= " Where tblCarga." & EJCmpVnd.NmCln_Crg.Empresa.ToString & " = ?"
-                Ret2 &= "   And tblCarga." & EJCmpVnd.NmCln_Crg.Codigo.ToString & "  = ?"
+                strSQL &= " Where tblCarga." & EJCmpVnd.NmCln_Crg.Empresa.ToString & " = ?"
+                strSQL &= "   And tblCarga." & EJCmpVnd.NmCln_Crg.Codigo.ToString & "  = ?"
 
-                If EJCmpVnd.PopuparDS(Ret2, myEstJaCmpVnd.dsCrg, myEstJaCmpVnd, myEstJaCmpVnd(NmCln_CmpVnd.Empresa), myEstJaCmpVnd(NmCln_CmpVnd.Carga)) Then
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-
-#Disable Warning IDE0059 ' Valor atribuído não é usado
-                Else
-#Enable Warning IDE0059 ' Valor atribuído não é usado
+                If Not EJCmpVnd.PopuparDS(strSQL, myEstJaCmpVnd.dsCrg, myEstJaCmpVnd, myEstJaCmpVnd(NmCln_CmpVnd.Empresa), myEstJaCmpVnd(NmCln_CmpVnd.Carga)) Then
                     Ret = "Registro de Carga :" & myEstJaCmpVnd(NmCln_CmpVnd.Carga) & TraceName & " Inválido!"
                 End If
             End If
@@ -563,44 +533,42 @@ Partial Public Class NFeIxtato
             ' stay after the cargo step.
             If Ret = NFeRET_Sucesso Then
 
-                Ret2 = "Select * From tblTransportador Where tblTransportador." & EJCmpVnd.NmCln_Tra.Codigo.ToString & " = ?"
-#Disable Warning IDE0059 ' Valor atribuído não é usado
-                If Not EJCmpVnd.PopuparDS(Ret2, myEstJaCmpVnd.dsTra, myEstJaCmpVnd, myEstJaCmpVnd.VlCln_Crg(NmCln_Crg.Transportador)) Then
+                strSQL = "Select * From tblTransportador Where tblTransportador." & EJCmpVnd.NmCln_Tra.Codigo.ToString & " = ?"
+                If Not EJCmpVnd.PopuparDS(strSQL, myEstJaCmpVnd.dsTra, myEstJaCmpVnd, myEstJaCmpVnd.VlCln_Crg(NmCln_Crg.Transportador)) Then
                     ' This message does not use TraceName and builds the record key itself.
                     Ret = "Registro de Trnasportador :" & myEstJaCmpVnd.VlCln_Crg(NmCln_Crg.Transportador) & " na CmpVnd :" & CodEmpresa & "." & TpCmpVnd & "." & CodCmpVnd & " Inválido!"
                 End If
-#Enable Warning IDE0059 ' Valor atribuído não é usado
             End If
 #End Region ' dsTra  
 #Region "dsCmpVndItm"
             If Ret = NFeRET_Sucesso Then
-                Ret2 = "Select * From tblCmpVndItem"
+                strSQL = "Select * From tblCmpVndItem"
 
                 ' Inner join: an item line whose Item has no matching tblItem.Codigo is left out
                 ' of dsCmpVndItm.
-                Ret2 &= " Inner Join tblItem" & " On tblCmpVndItem." & EJCmpVnd.NmCln_CmpVndItm.Item.ToString & " = tblItem." & EJCmpVnd.NmCln_Item.Codigo.ToString
+                strSQL &= " Inner Join tblItem" & " On tblCmpVndItem." & EJCmpVnd.NmCln_CmpVndItm.Item.ToString & " = tblItem." & EJCmpVnd.NmCln_Item.Codigo.ToString
 
-                Ret2 &= " Where tblCmpVndItem." & EJCmpVnd.NmCln_CmpVndItm.Empresa.ToString & " = ?"
-                Ret2 &= " And   tblCmpVndItem." & EJCmpVnd.NmCln_CmpVndItm.Tipo.ToString & "    = ?"
-                Ret2 &= " And   tblCmpVndItem." & EJCmpVnd.NmCln_CmpVndItm.CmpVnd.ToString & "    = ?"
+                strSQL &= " Where tblCmpVndItem." & EJCmpVnd.NmCln_CmpVndItm.Empresa.ToString & " = ?"
+                strSQL &= " And   tblCmpVndItem." & EJCmpVnd.NmCln_CmpVndItm.Tipo.ToString & "    = ?"
+                strSQL &= " And   tblCmpVndItem." & EJCmpVnd.NmCln_CmpVndItm.CmpVnd.ToString & "    = ?"
                 ' The result is ignored, so a record with no item lines still counts as a success.
-                If Not EJCmpVnd.PopuparDS(Ret2, myEstJaCmpVnd.dsCmpVndItm, myEstJaCmpVnd, myEstJaCmpVnd(NmCln_CmpVnd.Empresa), myEstJaCmpVnd(NmCln_CmpVnd.Tipo), myEstJaCmpVnd(NmCln_CmpVnd.Codigo)) Then
+                If Not EJCmpVnd.PopuparDS(strSQL, myEstJaCmpVnd.dsCmpVndItm, myEstJaCmpVnd, myEstJaCmpVnd(NmCln_CmpVnd.Empresa), myEstJaCmpVnd(NmCln_CmpVnd.Tipo), myEstJaCmpVnd(NmCln_CmpVnd.Codigo)) Then
                 End If
             End If
 #End Region 'dsCmpVndItm
 #Region "dsCmpVndPrc"
             If Ret = NFeRET_Sucesso Then
-                Ret2 = "Select * From tblCmpVndParcela"
+                strSQL = "Select * From tblCmpVndParcela"
 
                 ' Column names are taken from NmCln_CmpVndItm. They only work because
                 ' tblCmpVndParcela uses the same names Empresa, Tipo and CmpVnd, as
                 ' NmCln_CmpVndPrc lists.
-                Ret2 &= " Where tblCmpVndParcela." & EJCmpVnd.NmCln_CmpVndItm.Empresa.ToString & " = ?"
-                Ret2 &= " And   tblCmpVndParcela." & EJCmpVnd.NmCln_CmpVndItm.Tipo.ToString & "    = ?"
-                Ret2 &= " And   tblCmpVndParcela." & EJCmpVnd.NmCln_CmpVndItm.CmpVnd.ToString & "    = ?"
+                strSQL &= " Where tblCmpVndParcela." & EJCmpVnd.NmCln_CmpVndItm.Empresa.ToString & " = ?"
+                strSQL &= " And   tblCmpVndParcela." & EJCmpVnd.NmCln_CmpVndItm.Tipo.ToString & "    = ?"
+                strSQL &= " And   tblCmpVndParcela." & EJCmpVnd.NmCln_CmpVndItm.CmpVnd.ToString & "    = ?"
                 ' The result is ignored, so a record with no installments still counts as a
                 ' success.
-                If Not EJCmpVnd.PopuparDS(Ret2, myEstJaCmpVnd.dsCmpVndPrc, myEstJaCmpVnd, myEstJaCmpVnd(NmCln_CmpVnd.Empresa), myEstJaCmpVnd(NmCln_CmpVnd.Tipo), myEstJaCmpVnd(NmCln_CmpVnd.Codigo)) Then
+                If Not EJCmpVnd.PopuparDS(strSQL, myEstJaCmpVnd.dsCmpVndPrc, myEstJaCmpVnd, myEstJaCmpVnd(NmCln_CmpVnd.Empresa), myEstJaCmpVnd(NmCln_CmpVnd.Tipo), myEstJaCmpVnd(NmCln_CmpVnd.Codigo)) Then
                 End If
             End If
 #End Region 'dsCmpVndPrc
@@ -637,7 +605,6 @@ Partial Public Class NFeIxtato
                     Exit For
                 Next
 
-                myAdapter = Nothing
             End If
             Return Ret
         End Function
@@ -667,7 +634,6 @@ Partial Public Class NFeIxtato
                     Exit For
                 Next
 
-                myAdapter = Nothing
             End If
             Return Ret
         End Function

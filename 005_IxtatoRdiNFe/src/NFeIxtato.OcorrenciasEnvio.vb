@@ -5,7 +5,6 @@ Imports RDI.NFe2.Business
 #End Region
 Partial Public Class NFeIxtato
 
-#Region "Properties"
 
 #Region "Ocorrencias"
 
@@ -140,7 +139,6 @@ Partial Public Class NFeIxtato
 
 #End Region
 
-#End Region
 
     ''' <summary>
     ''' Signs the infNFe element of the unsigned XML into the signed-files folder and logs the
@@ -270,14 +268,14 @@ ToURL:
                           "Tentativa de Transmissão do Envelope retornou String.XML.Vazia"
             Else
                 'Validação do CStat para definir se pode prosseguir na consulta de recibo:
-                Dim str As TRetEnviNFe = XMLUtils.CarregaXML_STR(MsNFe.strXmlReciboTransmissaoEnvelope, RDI.NFe2.SchemaXML.VersaoXML.v_NT2013_005, "TRetEnviNFe")
+                Dim retEnviNFe As TRetEnviNFe = XMLUtils.CarregaXML_STR(MsNFe.strXmlReciboTransmissaoEnvelope, RDI.NFe2.SchemaXML.VersaoXML.v_NT2013_005, "TRetEnviNFe")
                 ' Only cStat 103 lets the flow continue to the receipt query. Any other value
                 ' becomes a failure carrying cStat and xMotivo.
-                MsNFe.strReciboTransmissaoEnvelopeCStat = str.cStat
-                MsNFe.strReciboTransmissaoEnvelopeXMotivo = str.xMotivo
+                MsNFe.strReciboTransmissaoEnvelopeCStat = retEnviNFe.cStat
+                MsNFe.strReciboTransmissaoEnvelopeXMotivo = retEnviNFe.xMotivo
                 ' When the return has no infRec, the stored receipt number is left as it was.
-                If Not str.Item Is Nothing Then
-                    MsNFe.strReciboTransmissaoEnvelopeNumeroRecibo = DirectCast(str.Item, TRetEnviNFeInfRec).nRec
+                If Not retEnviNFe.Item Is Nothing Then
+                    MsNFe.strReciboTransmissaoEnvelopeNumeroRecibo = DirectCast(retEnviNFe.Item, TRetEnviNFeInfRec).nRec
                 End If
 
                 'Processamento limitado ao cStat 103
@@ -418,9 +416,9 @@ ToURL:
     Public Shared Function Xml06_GeraDanfeNFe(ByRef MsNFe As NFeIxtato) As String
         MsNFe.Ocorrencias.Add(NameOf(Xml06_GeraDanfeNFe), "Iniciando ...")
         Dim retorno As String = String.Empty
-        Dim protNFe As New TNfeProc
+        Dim nfeProc As New TNfeProc
         Try
-            With protNFe
+            With nfeProc
                 ' The invoice comes from the in-memory MsNFe.TNFe, while the protocol comes from
                 ' the receipt file saved by Xml05_ConsultarRecibo.
                 .NFe = MsNFe.TNFe
@@ -428,7 +426,7 @@ ToURL:
                 .protNFe = DirectCast(XMLUtils.CarregaXML_HD(MsNFe.strXmlReciboPath, RDI.NFe2.SchemaXML.VersaoXML.v_NT2013_005, "TProtNFe"), TProtNFe)
             End With
 
-            Dim cfeRESPOSTATemp As String = XMLUtils.GetXML(protNFe, RDI.NFe2.SchemaXML.VersaoXML.v_NT2013_005)
+            Dim cfeRESPOSTATemp As String = XMLUtils.GetXML(nfeProc, RDI.NFe2.SchemaXML.VersaoXML.v_NT2013_005)
             Dim pdfDanfeCfe As Byte() = RDI.NFe2.Business.NFeUtils.GerarDANFePDF(cfeRESPOSTATemp, MsNFe.strLogoPath)
 
             If IO.File.Exists(MsNFe.strPdfDanfePath) Then

@@ -272,13 +272,13 @@ Partial Public Class NFeIxtato
     ''' 01 – Operação Tributável (base de cálculo = valor da operação alíquota normal (cumulativo/não cumulativo));
     ''' 02 - Operação Tributável (base de cálculo = valor da operação (alíquota diferenciada));
     ''' </summary>
-    ''' <param name="clnS06_CodSituacaoTributCPFINS"></param>
+    ''' <param name="clnS06_CodSituacaoTributCOFINS"></param>
     ''' <returns></returns>
-    Private Shared Function Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSAliqCST(clnS06_CodSituacaoTributCPFINS As String) As RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSAliqCST
+    Private Shared Function Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSAliqCST(clnS06_CodSituacaoTributCOFINS As String) As RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSAliqCST
         Dim valor_retornar As RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSAliqCST
         ' Only 01 and 02 are accepted here. Codes 04 to 09 and 49 to 99 belong to the other two
         ' S06 parsers and throw if passed to this one.
-        Select Case (Left(clnS06_CodSituacaoTributCPFINS, 2))
+        Select Case (Left(clnS06_CodSituacaoTributCOFINS, 2))
             Case Left("01 – Operação Tributável (base de cálculo = valor da operação alíquota normal (cumulativo/não cumulativo));", 2)
                 valor_retornar = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSAliqCST.Item01
             Case Left("02 - Operação Tributável (base de cálculo = valor da operação (alíquota diferenciada));", 2)
@@ -286,7 +286,7 @@ Partial Public Class NFeIxtato
             Case Else
                 Throw New Exception("Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSAliqCST" & vbNewLine &
                                     "Valor fora da enumeração" & vbNewLine &
-                                    "clnS06_CodSituacaoTributCPFINS" & clnS06_CodSituacaoTributCPFINS)
+                                    "clnS06_CodSituacaoTributCOFINS" & clnS06_CodSituacaoTributCOFINS)
         End Select
         Return valor_retornar
     End Function
@@ -301,15 +301,15 @@ Partial Public Class NFeIxtato
     '''  08 - Operação Sem Incidência da Contribuição;
     '''  09 - Operação com Suspensão da Contribuição;
     ''' </summary>
-    ''' <param name="clnS06_CodSituacaoTributCPFINS"></param>
+    ''' <param name="clnS06_CodSituacaoTributCOFINS"></param>
     ''' <returns></returns>
-    Private Shared Function Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSNTCST(clnS06_CodSituacaoTributCPFINS As String) As RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSNTCST
+    Private Shared Function Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSNTCST(clnS06_CodSituacaoTributCOFINS As String) As RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSNTCST
 
         Dim valor_retornar As RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSNTCST
         ' Only 04 to 09 are accepted here. The same S06 field is split across three functions, so
         ' the caller must pick the one for the code's group, and a code such as "01" passed here
         ' throws.
-        Select Case (Left(clnS06_CodSituacaoTributCPFINS, 2))
+        Select Case (Left(clnS06_CodSituacaoTributCOFINS, 2))
             Case Left("04 - Operação Tributável (tributação monofásica (alíquota zero));", 2)
                 valor_retornar = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSNTCST.Item04
             Case Left("05 - Operação Tributável (Substituição Tributária);", 2)
@@ -325,7 +325,7 @@ Partial Public Class NFeIxtato
             Case Else
                 Throw New Exception("Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSNTCST" & vbNewLine &
                                     "Valor fora da enumeração" & vbNewLine &
-                                    "clnS06_CodSituacaoTributCPFINS" & clnS06_CodSituacaoTributCPFINS)
+                                    "clnS06_CodSituacaoTributCOFINS" & clnS06_CodSituacaoTributCOFINS)
         End Select
         ' This is reached only for a prefix between "04" and "09"; others have already thrown.
         Return valor_retornar
@@ -359,15 +359,15 @@ Partial Public Class NFeIxtato
     '''  98 - Outras Operações de Entrada;
     '''  99 - Outras Operações;
     ''' </summary>
-    ''' <param name="clnS06_CodSituacaoTributCPFINS"></param>
+    ''' <param name="clnS06_CodSituacaoTributCOFINS"></param>
     ''' <returns></returns>
-    Private Shared Function Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSOutrCST(clnS06_CodSituacaoTributCPFINS As String) As RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSOutrCST
+    Private Shared Function Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSOutrCST(clnS06_CodSituacaoTributCOFINS As String) As RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSOutrCST
 
         Dim valor_retornar As RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSOutrCST
         ' This covers 49 to 56, 60 to 67, 70 to 75, 98 and 99. Gaps such as 57 or 68, and the
         ' codes handled by the other S06 parsers, all throw. Labels are tested top to bottom, so a
         ' repeated two-character prefix would leave the later case unreachable.
-        Select Case (Left(clnS06_CodSituacaoTributCPFINS, 2))
+        Select Case (Left(clnS06_CodSituacaoTributCOFINS, 2))
             Case Left("49 - Outras Operações de Saída;", 2)
                 valor_retornar = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSOutrCST.Item49
             Case Left("50 - Operação com Direito a Crédito - Vinculada Exclusivamente a Receita Tributada no Mercado Interno;", 2)
@@ -419,7 +419,7 @@ Partial Public Class NFeIxtato
             Case Else
                 Throw New Exception("Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSOutrCST" & vbNewLine &
                                     "Valor fora da enumeração" & vbNewLine &
-                                    "clnS06_CodSituacaoTributCPFINS" & clnS06_CodSituacaoTributCPFINS)
+                                    "clnS06_CodSituacaoTributCOFINS" & clnS06_CodSituacaoTributCOFINS)
         End Select
         ' This is reached only when one of the listed two-character codes matched; unmatched
         ' prefixes throw before this point.

@@ -10,42 +10,42 @@ Partial Public Class NFeIxtato
     ''' of each Case label is compared; the rest of the label text is for reading. Input that
     ''' matches no label throws.
     ''' </summary>
-    Private Shared Function Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(ByVal clnN11_orig_OrigemMercadoria As String) As RDI.NFe2.SchemaXML310.Torig
+    Private Shared Function Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig(ByVal clnN11_orig_OrigemMercadoria As String) As RDI.NFe2.SchemaXML310.Torig
 
-        Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig = Nothing
+        Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig = Nothing
 
         ' An empty input falls through to Case Else and throws.
         Select Case Left(clnN11_orig_OrigemMercadoria, 1)
 
             Case Left("0 - Nacional", 1)
-                Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._0
+                Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._0
 
             Case Left("1 – Estrangeira – Importação direta", 1)
-                Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._1
+                Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._1
 
             Case Left("2 – Estrangeira – Adquirida no mercado interno", 1)
-                Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._2
+                Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._2
 
             Case Left("3 - Nacional, mercadoria ou bem com Conteúdo de Importação superior a 40% e inferior ou igual a 70%;", 1)
-                Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._3
+                Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._3
 
             Case Left("4 - Nacional, cuja produção tenha sido feita em conformidade com os processos produtivos básicos de que tratam as legislações citadas nos Ajustes;", 1)
-                Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._4
+                Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._4
 
             Case Left("5 - Nacional, mercadoria ou bem com Conteúdo de Importação inferior ou igual a 40%;", 1)
-                Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._5
+                Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._5
 
             Case Left("6 - Estrangeira - Importação direta, sem similar nacional, constante em lista da CAMEX e gás natural;", 1)
-                Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._6
+                Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._6
 
             Case Left("7 - Estrangeira - Adquirida no mercado interno, sem similar nacional, constante lista CAMEX e gás natural.", 1)
-                Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._7
+                Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._7
 
             Case Left("8 - Nacional, mercadoria ou bem com Conteúdo de Importação superior a 70%;", 1)
-                Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._8
+                Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.Torig._8
 
             Case Else
-                Throw New System.Exception("Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig" & vbCrLf & "Valor fora da enumeração" & vbCrLf & "clnN11_orig_OrigemMercadoria" & clnN11_orig_OrigemMercadoria)
+                Throw New System.Exception("Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig" & vbCrLf & "Valor fora da enumeração" & vbCrLf & "clnN11_orig_OrigemMercadoria" & clnN11_orig_OrigemMercadoria)
 
         End Select
 
@@ -83,34 +83,34 @@ Partial Public Class NFeIxtato
     ''' <summary>
     ''' Maps the ICMS ST tax base mode to the ICMS10 modBCST value, despite the Torig in the name.
     ''' </summary>
-    Private Shared Function Parser_Gnt24_N18_modBCST_TNFeInfNFeDetImpostoICMSICMS10ModBCST_to_SchemaXML310_Torig(ByVal clnN18_modBCST As String) As RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST
+    Private Shared Function Parser_Gnt24_N18_modBCST_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS10ModBCST(ByVal clnN18_modBCST As String) As RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST
 
-        Parser_Gnt24_N18_modBCST_TNFeInfNFeDetImpostoICMSICMS10ModBCST_to_SchemaXML310_Torig = Nothing
+        Parser_Gnt24_N18_modBCST_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS10ModBCST = Nothing
 
         ' Only the first character of the input is compared, so any text after the digit is
         ' ignored.
         Select Case Left(clnN18_modBCST, 1)
 
             Case Left("0=Preço tabelado ou máximo sugerido;", 1)
-                Parser_Gnt24_N18_modBCST_TNFeInfNFeDetImpostoICMSICMS10ModBCST_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST._0
+                Parser_Gnt24_N18_modBCST_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS10ModBCST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST._0
 
             Case Left("1=Lista Negativa (valor);", 1)
-                Parser_Gnt24_N18_modBCST_TNFeInfNFeDetImpostoICMSICMS10ModBCST_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST._1
+                Parser_Gnt24_N18_modBCST_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS10ModBCST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST._1
 
             Case Left("2=Lista Positiva (valor);", 1)
-                Parser_Gnt24_N18_modBCST_TNFeInfNFeDetImpostoICMSICMS10ModBCST_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST._2
+                Parser_Gnt24_N18_modBCST_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS10ModBCST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST._2
 
             Case Left("3=Lista Neutra (valor);", 1)
-                Parser_Gnt24_N18_modBCST_TNFeInfNFeDetImpostoICMSICMS10ModBCST_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST._3
+                Parser_Gnt24_N18_modBCST_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS10ModBCST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST._3
 
             Case Left("4=Margem Valor Agregado (%);", 1)
-                Parser_Gnt24_N18_modBCST_TNFeInfNFeDetImpostoICMSICMS10ModBCST_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST._4
+                Parser_Gnt24_N18_modBCST_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS10ModBCST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST._4
 
             Case Left("5=Pauta (valor); (v2.0)", 1)
-                Parser_Gnt24_N18_modBCST_TNFeInfNFeDetImpostoICMSICMS10ModBCST_to_SchemaXML310_Torig = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST._5
+                Parser_Gnt24_N18_modBCST_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS10ModBCST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST._5
 
             Case Else
-                Throw New System.Exception("Parser_Gnt24_N18_modBCST_TNFeInfNFeDetImpostoICMSICMS10ModBCST_to_SchemaXML310_Torig" & vbCrLf & "Valor fora da enumeração" & vbCrLf & "clnN18_modBCST" & clnN18_modBCST)
+                Throw New System.Exception("Parser_Gnt24_N18_modBCST_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS10ModBCST" & vbCrLf & "Valor fora da enumeração" & vbCrLf & "clnN18_modBCST" & clnN18_modBCST)
 
         End Select
 

@@ -132,7 +132,7 @@ Partial Public Class NFeIxtato
     ''' <summary>
     ''' Maps the one-digit destination code to IdDest from the 3.10 schema, not to the base schema.
     ''' </summary>
-    Private Shared Function Parser_Gnt24_B11a_to_TNFeInfNFeIdeTpNF(clnB11a_idDest As String) As NFe310.TNFeInfNFeIdeIdDest
+    Private Shared Function Parser_Gnt24_B11a_to_TNFeInfNFeIdeIdDest(clnB11a_idDest As String) As NFe310.TNFeInfNFeIdeIdDest
         Dim result As NFe310.TNFeInfNFeIdeIdDest = NFe310.TNFeInfNFeIdeIdDest.Item1Operaçãointerna
 
         'https://app-vlab.labmatica.com/materiais/NFE/c3_Guia_de_Validacoes_D.html#gernfe40_b11a_-_tipo-de-operacao
@@ -150,7 +150,7 @@ Partial Public Class NFeIxtato
                 result = NFe310.TNFeInfNFeIdeIdDest.Item3Operaçãocomexterior
 
             Case Else
-                Throw New Exception("Parser_Gnt24_B11a_to_TNFeInfNFeIdeTpNF" & vbCrLf _
+                Throw New Exception("Parser_Gnt24_B11a_to_TNFeInfNFeIdeIdDest" & vbCrLf _
                                     & "Valor fora da enumeração" & vbCrLf _
                                     & "clnB11a_idDest" & clnB11a_idDest)
 
@@ -160,7 +160,7 @@ Partial Public Class NFeIxtato
 
     End Function
 
-    Private Shared Function Parser_Gnt24_B21_to_TNFeInfNFeIdeTpNF(clnB21_tpImp As String) As NFe310.TNFeInfNFeIdeTpImp
+    Private Shared Function Parser_Gnt24_B21_to_TNFeInfNFeIdeTpImp(clnB21_tpImp As String) As NFe310.TNFeInfNFeIdeTpImp
         Dim result As NFe310.TNFeInfNFeIdeTpImp = NFe310.TNFeInfNFeIdeTpImp.Item0SemgeraçãodeDANFE
 
         ' The same one-character rule applies here: "0" to "5" are accepted, and "6" and above
@@ -185,7 +185,7 @@ Partial Public Class NFeIxtato
                 result = NFe310.TNFeInfNFeIdeTpImp.Item5DANFENFCeemmensagemeletrônica
 
             Case Else
-                Throw New Exception("Parser_Gnt24_B21_to_TNFeInfNFeIdeTpNF" & vbCrLf _
+                Throw New Exception("Parser_Gnt24_B21_to_TNFeInfNFeIdeTpImp" & vbCrLf _
                         & "Valor fora da enumeração" & vbCrLf _
                         & "clnB21_tpImp" & clnB21_tpImp)
 

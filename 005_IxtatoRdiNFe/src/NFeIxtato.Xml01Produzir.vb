@@ -72,9 +72,9 @@ Partial Public Class NFeIxtato
                 Case "1" : .tpNF = RDI.NFe2.SchemaXML310.TNFeInfNFeIdeTpNF.Item1
             End Select
 
-            .idDest = Parser_Gnt24_B11a_to_TNFeInfNFeIdeTpNF(GntCmpVnd.VlCln_CmpVnd(EJCmpVnd.NmCln_CmpVnd.B11a_idDest))
+            .idDest = Parser_Gnt24_B11a_to_TNFeInfNFeIdeIdDest(GntCmpVnd.VlCln_CmpVnd(EJCmpVnd.NmCln_CmpVnd.B11a_idDest))
             .cMunFG = GntCmpVnd.VlCln_CmpVnd(EJCmpVnd.NmCln_CmpVnd.B12_cMunFG)
-            .tpImp = Parser_Gnt24_B21_to_TNFeInfNFeIdeTpNF(GntCmpVnd.VlCln_CmpVnd(EJCmpVnd.NmCln_CmpVnd.B21_tpImp))
+            .tpImp = Parser_Gnt24_B21_to_TNFeInfNFeIdeTpImp(GntCmpVnd.VlCln_CmpVnd(EJCmpVnd.NmCln_CmpVnd.B21_tpImp))
             .tpEmis = Parser_Gnt24_B22_to_SchemaXMLTNFeInfNFeIdeTpEmis(GntCmpVnd.VlCln_CmpVnd(EJCmpVnd.NmCln_CmpVnd.B22_tpEmis))
             .cDV = GntCmpVnd.VlCln_CmpVnd(EJCmpVnd.NmCln_CmpVnd.B23_DigitoVerificadorChaveAcesso)
 
@@ -101,7 +101,6 @@ Partial Public Class NFeIxtato
             .xFant = GntCmpVnd.VlCln_Emp(EJCmpVnd.NmCln_Emp.Fantasia)
 
             .ItemElementName = RDI.NFe2.SchemaXML.ITCTypeCNPJCPF.CNPJ
-            .IE = ""
             .IE = Ixtato.Diversos.Metodos.ManterSomenteNumeros(GntCmpVnd.VlCln_Emp(EJCmpVnd.NmCln_Emp.Insc))
 
 
@@ -204,8 +203,8 @@ Partial Public Class NFeIxtato
         Dim TotalValorICMSST As Double = 0.0
         Dim TotalValorICMSST_str As String = String.Empty
 
-        Dim totaVprodCompra As Double = 0.0
-        Dim totaVprodCompra_str As String = String.Empty
+        Dim TotalVprodCompra As Double = 0.0
+        Dim TotalVprodCompra_str As String = String.Empty
 
         Dim TotalValorFrete As Double = 0.0
         Dim TotalValorFrete_str As String = String.Empty
@@ -248,7 +247,7 @@ Partial Public Class NFeIxtato
             TotalValorICMSDeson_str = String.Empty
             TotalBaseCalculoICMSST_str = String.Empty
             TotalValorICMSST_str = String.Empty
-            totaVprodCompra_str = String.Empty
+            TotalVprodCompra_str = String.Empty
             TotalValorFrete_str = String.Empty
             TotalValorSeguro_str = String.Empty
             TotalValorDesconto_str = String.Empty
@@ -304,7 +303,7 @@ Partial Public Class NFeIxtato
 
                 ' The raw VlCusto string, not the formatted vProd, feeds the products total.
                 ' Change this together with vProd's source.
-                totaVprodCompra_str = GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.VlCusto, IndexItem)
+                TotalVprodCompra_str = GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.VlCusto, IndexItem)
 
 
                 ' The taxable GTIN, unit, quantity and unit price copy the commercial ones, so
@@ -346,7 +345,7 @@ Partial Public Class NFeIxtato
                     '00   Tributada integralmente
                     icms.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS00()
                     With CType(icms.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS00)
-                        .orig = Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
+                        .orig = Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
                         .CST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS00CST._00
                         .modBC = Parser_Gnt24_N13_modBC_ModalidadeBcICMS_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS00ModBC(GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.N13_modBC_ModalidadeBcICMS, IndexItem))
                         .vBC = Ixtato.Diversos.Metodos.FormatNFeMoeda( _
@@ -375,7 +374,7 @@ Partial Public Class NFeIxtato
                         .modBC = Parser_Gnt24_N13_modBC_ModalidadeBcICMS_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS00ModBC(GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.N13_modBC_ModalidadeBcICMS, IndexItem))
                         ' CST 10 always sends modBCST 0, whereas CST 30 reads it from N18.
                         .modBCST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS10ModBCST._0
-                        .orig = Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
+                        .orig = Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
 
                         .vBC = Ixtato.Diversos.Metodos.FormatNFeMoeda( _
                                   GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.N15_ValorBaseCalculoICMS, IndexItem))
@@ -420,7 +419,7 @@ Partial Public Class NFeIxtato
 
                         .modBC = Parser_Gnt24_N13_modBC_ModalidadeBcICMS_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS00ModBC(GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.N13_modBC_ModalidadeBcICMS, IndexItem))
 
-                        .orig = Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
+                        .orig = Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
 
                         .pRedBC = Ixtato.Diversos.Metodos.FormatNFeNumero( _
                             GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.N14_pRedBC, IndexItem), intCasasDecimalPercentual, True)
@@ -445,11 +444,11 @@ Partial Public Class NFeIxtato
                     icms.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS30()
                     With CType(icms.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS30)
 
-                        .orig = Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
+                        .orig = Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
 
                         .CST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS30CST._30
 
-                        .modBCST = Parser_Gnt24_N18_modBCST_TNFeInfNFeDetImpostoICMSICMS10ModBCST_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.N18_modBCST, IndexItem))
+                        .modBCST = Parser_Gnt24_N18_modBCST_to_SchemaXML310_TNFeInfNFeDetImpostoICMSICMS10ModBCST(GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.N18_modBCST, IndexItem))
 
                         .pMVAST = Ixtato.Diversos.Metodos.FormatNFeNumero( _
                             GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.N19_pMVAST, IndexItem), intCasasDecimalPercentual, True)
@@ -478,7 +477,7 @@ Partial Public Class NFeIxtato
                     icms.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS40()
                     With CType(icms.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS40)
 
-                        .orig = Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
+                        .orig = Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
 
                         .CST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS40CST._40
 
@@ -491,7 +490,7 @@ Partial Public Class NFeIxtato
                     icms.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS40()
                     With CType(icms.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS40)
 
-                        .orig = Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
+                        .orig = Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
 
                         .CST = If(CST_Valor = Left("41 - Não tributada", 2), RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS40CST._41, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS40CST._50)
 
@@ -503,7 +502,7 @@ Partial Public Class NFeIxtato
                     icms.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS51()
                     With CType(icms.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS51)
 
-                        .orig = Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
+                        .orig = Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
 
                         .CST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS51CST._51
 
@@ -514,7 +513,7 @@ Partial Public Class NFeIxtato
                     icms.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS60()
                     With CType(icms.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS60)
 
-                        .orig = Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
+                        .orig = Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
 
                         .CST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS60CST._60
 
@@ -526,7 +525,7 @@ Partial Public Class NFeIxtato
                     icms.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS70()
                     With CType(icms.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS70)
 
-                        .orig = Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
+                        .orig = Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
 
                         .CST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS70CST._70
 
@@ -572,7 +571,7 @@ Partial Public Class NFeIxtato
                     icms.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS90()
                     With CType(icms.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS90)
 
-                        .orig = Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
+                        .orig = Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
 
                         .CST = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMS90CST._90
                     End With
@@ -591,7 +590,7 @@ Partial Public Class NFeIxtato
 
                     .CSOSN = RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoICMSICMSSN101CSOSN._101
 
-                    .orig = Parser_Gnt24_N11_orig_ModalidadeBcICMS_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
+                    .orig = Parser_Gnt24_N11_orig_OrigemMercadoria_to_SchemaXML310_Torig(GntCmpVnd.VlCln_CmpVndItmPRO(EJCmpVnd.NmCln_Item.N11_OrigemMercadoria, IndexItem))
 
                     .pCredSN = Ixtato.Diversos.Metodos.FormatNFeNumero( _
                             GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.N16_pICMS_AliquotaICMS, IndexItem), intCasasDecimalPercentual, True)
@@ -710,9 +709,9 @@ Partial Public Class NFeIxtato
             MsNFe.TNFe.infNFe.det(IndexItem).imposto.COFINS = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINS
 
             ' Unlike PIS, the trimmed COFINS code itself is what each parser receives.
-            Dim CST_Valor_CONFINS As String = GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.S06_CodSituacaoTributCOFINS, IndexItem).Trim
+            Dim CST_Valor_COFINS As String = GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.S06_CodSituacaoTributCOFINS, IndexItem).Trim
 
-            Select Case CST_Valor_CONFINS
+            Select Case CST_Valor_COFINS
                 Case "01", "02"
                     'COFINS Tributados pela Alíquota
                     'Código de Situação Tributária  01  -  Tributada com Alíquota Básica ou 02  -  Tributada com Alíquota diferenciada
@@ -720,7 +719,7 @@ Partial Public Class NFeIxtato
                     MsNFe.TNFe.infNFe.det(IndexItem).imposto.COFINS.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSAliq
                     With CType(MsNFe.TNFe.infNFe.det(IndexItem).imposto.COFINS.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSAliq)
 
-                        .CST = Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSAliqCST(CST_Valor_CONFINS)
+                        .CST = Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSAliqCST(CST_Valor_COFINS)
 
                         .pCOFINS = Ixtato.Diversos.Metodos.FormatNFeNumero( _
                           GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.S08_pCOFINS_AlicotaCOFINS, IndexItem), intCasasDecimalPercentual, True)
@@ -760,7 +759,7 @@ Partial Public Class NFeIxtato
 
                     MsNFe.TNFe.infNFe.det(IndexItem).imposto.COFINS.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSNT
                     With CType(MsNFe.TNFe.infNFe.det(IndexItem).imposto.COFINS.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSNT)
-                        .CST = Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSNTCST(CST_Valor_CONFINS)
+                        .CST = Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSNTCST(CST_Valor_COFINS)
 
                     End With
 
@@ -775,7 +774,7 @@ Partial Public Class NFeIxtato
                     MsNFe.TNFe.infNFe.det(IndexItem).imposto.COFINS.Item = New RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSOutr
                     With CType(MsNFe.TNFe.infNFe.det(IndexItem).imposto.COFINS.Item, RDI.NFe2.SchemaXML310.TNFeInfNFeDetImpostoCOFINSCOFINSOutr)
 
-                        .CST = Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSOutrCST(CST_Valor_CONFINS)
+                        .CST = Parser_Gnt24_S06_to_SchemaXML310_TNFeInfNFeDetImpostoCOFINSCOFINSOutrCST(CST_Valor_COFINS)
                         '99   Outras Operações   TNFeInfNFeDetImpostoCOFINSCOFINSOutr
 
                         .Items = New String() {Ixtato.Diversos.Metodos.FormatNFeMoeda(GntCmpVnd.VlCln_CmpVndItm(EJCmpVnd.NmCln_CmpVndItm.S07_ValorBaseCalculoCOFINS, IndexItem)),
@@ -814,8 +813,8 @@ Partial Public Class NFeIxtato
                 End If
             End If
 
-            If IsNumeric(totaVprodCompra_str) Then
-                totaVprodCompra += CDbl(totaVprodCompra_str)
+            If IsNumeric(TotalVprodCompra_str) Then
+                TotalVprodCompra += CDbl(TotalVprodCompra_str)
             End If
 
             If IsNumeric(TotalValorFrete_str) Then
@@ -881,7 +880,7 @@ Partial Public Class NFeIxtato
         ' vNF = ST + products + freight + insurance + II + IPI + other expenses − (desonerated
         ' ICMS + discount). ICMS, PIS and COFINS are not added. Example: products 100.00, ST 5.00
         ' and discount 2.00 give 103.00. The same total becomes vPag for model 65.
-        TotalDaNota = (TotalValorICMSST + totaVprodCompra + TotalValorFrete + TotalValorSeguro + TotalValorII + TotalValorIPI + TotalOutrasDespesasAcessorias) _
+        TotalDaNota = (TotalValorICMSST + TotalVprodCompra + TotalValorFrete + TotalValorSeguro + TotalValorII + TotalValorIPI + TotalOutrasDespesasAcessorias) _
                       - (TotalValorICMSDeson + TotalValorDesconto)
 
         MsNFe.TNFe.infNFe.total = New RDI.NFe2.SchemaXML310.TNFeInfNFeTotal
@@ -894,7 +893,7 @@ Partial Public Class NFeIxtato
             .vBCST = Ixtato.Diversos.Metodos.FormatNFeMoeda(TotalBaseCalculoICMSST.ToString)
             .vST = Ixtato.Diversos.Metodos.FormatNFeMoeda(TotalValorICMSST.ToString)
 
-            .vProd = Ixtato.Diversos.Metodos.FormatNFeMoeda(totaVprodCompra.ToString)
+            .vProd = Ixtato.Diversos.Metodos.FormatNFeMoeda(TotalVprodCompra.ToString)
 
             .vFrete = Ixtato.Diversos.Metodos.FormatNFeMoeda(TotalValorFrete.ToString)
             .vSeg = Ixtato.Diversos.Metodos.FormatNFeMoeda(TotalValorSeguro.ToString)
@@ -926,7 +925,6 @@ Partial Public Class NFeIxtato
                 ' 12 - Vale Presente
                 ' 13 - Vale Combustível
                 ' 99 - Outros
-                .tPag = Nothing
                 .tPag = RDI.NFe2.SchemaXML310.TNFeInfNFePagTPag._01
 
                 ' For model 65 there is a single payment, for the full vNF and with the type fixed
