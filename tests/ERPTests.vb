@@ -2,7 +2,7 @@ Imports MadeCubator
 Imports Ixtato.RdiNFe
 
 ''' <summary>
-''' The ERP's Access database read through the Jet stand-in (stubs/Jet), by 003's ERP_Auxilair.
+''' The ERP's Access database read through the Jet stand-in (stubs/Jet), by 003's ERP_Auxiliar.
 ''' </summary>
 Public Class ERPTests
 
@@ -13,7 +13,7 @@ Public Class ERPTests
         Dim banco As String = CriarBancoERP(Path.Combine(pasta, "Gerentao.mdb"),
             "INSERT INTO tblCliente(Codigo, Nome) VALUES ('00000002', 'SERRARIA BETA  '), ('00000001', 'MADEIREIRA ALFA'), ('', 'SEM CODIGO'), ('00000009', ' ')",
             "INSERT INTO tblItem(Codigo, Nome) VALUES ('00000010', 'TABUA DE PINUS'), ('00000011', 'CAIBRO')")
-        Dim erp As New ERP_Auxilair(ERP_Auxilair.ERPsIxtaTo.Gerentao)
+        Dim erp As New ERP_Auxiliar(ERP_Auxiliar.ERPsIxtaTo.Gerentao)
         Assert.True(erp.PopularListaCliente(banco).MyReturnIsSucess)
         Assert.Equal({"MADEIREIRA ALFA", "SERRARIA BETA"}, erp.MyListaClientes.Select(Function(c) c.Nome))
         Assert.Equal({"00000001", "00000002"}, erp.MyListaClientes.Select(Function(c) c.ID))
@@ -23,7 +23,7 @@ Public Class ERPTests
 
     <Fact>
     Public Sub PopularListas_falham_com_tabela_vazia_ou_arquivo_ausente()
-        Dim erp As New ERP_Auxilair(ERP_Auxilair.ERPsIxtaTo.Gerentao)
+        Dim erp As New ERP_Auxiliar(ERP_Auxiliar.ERPsIxtaTo.Gerentao)
         Dim vazio As Ixtato.Diversos.FunctionReg = erp.PopularListaCliente(CriarBancoERP(Path.Combine(pasta, "Vazio.mdb")))
         Assert.False(vazio.MyReturnIsSucess)
         Assert.Empty(erp.MyListaClientes)

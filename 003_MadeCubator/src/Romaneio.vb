@@ -31,7 +31,7 @@ Imports Ixtato.Diversos.IxtatoHtml
         Me._MyID = Guid.NewGuid.ToString
     End Sub
 
-    Public MyERPdef As New ERP_Auxilair(ERP_Auxilair.ERPsIxtaTo.Gerentao)
+    Public MyERPdef As New ERP_Auxiliar(ERP_Auxiliar.ERPsIxtaTo.Gerentao)
 
     ''' <summary>
     ''' The extension has no dot. The filters follow the dialog format of description|pattern pairs.

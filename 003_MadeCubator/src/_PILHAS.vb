@@ -375,8 +375,8 @@ Public Class PilhaMad
                 enumVolumeToSigla = "Polegadas^3"
         End Select
     End Function
-    Private Sub SomarMeusValoresrDimensoes()
-        SomarValoresrDimensoes(Me)
+    Private Sub SomarMeusValoresDimensoes()
+        SomarValoresDimensoes(Me)
     End Sub
     ''' <summary>
     ''' Each total is summed over the pieces in the units chosen at call time. An empty stack
@@ -411,7 +411,7 @@ Public Class PilhaMad
         Return somaVolume
     End Function
 
-    Private Shared Sub SomarValoresrDimensoes(ByRef cubMAD As PilhaMad)
+    Private Shared Sub SomarValoresDimensoes(ByRef cubMAD As PilhaMad)
         cubMAD._SomaESP = 0.0#
         cubMAD._SomaLRG = 0.0#
         cubMAD._SomaCmp = 0.0#

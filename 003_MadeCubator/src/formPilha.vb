@@ -233,7 +233,7 @@ Public Class formPilha
             Else
                 With .Items
                     .Clear()
-                    For Each ITEM As ERP_Auxilair.ERP_Item In MyCubMadPilha.MyRom.MyERPdef.MyListaItens
+                    For Each ITEM As ERP_Auxiliar.ERP_Item In MyCubMadPilha.MyRom.MyERPdef.MyListaItens
                         .Add(ITEM.Nome & " - " & ITEM.ID)
                     Next
                 End With
@@ -258,8 +258,8 @@ Public Class formPilha
         If Not cboERPitemTEXT = String.Empty Then
 
             Select Case MyCubMadPilha.MyRom.MyERPdef.TipoERP
-                Case ERP_Auxilair.ERPsIxtaTo.ERPratico
-                Case ERP_Auxilair.ERPsIxtaTo.Gerentao
+                Case ERP_Auxiliar.ERPsIxtaTo.ERPratico
+                Case ERP_Auxiliar.ERPsIxtaTo.Gerentao
                     ' Combo entries are "Nome - ID", so the code is the last FieldCodItemSize
                     ' characters. With a size of 6, "PINUS - 000123" gives "000123". ERPratico
                     ' and other ERP types return an empty code.
@@ -335,11 +335,11 @@ Public Class formPilha
 
     Protected Friend Sub FormatarValorControles()
         Select Case MyCubMadPilha.MyRom.MyERPdef.TipoERP
-            Case ERP_Auxilair.ERPsIxtaTo.Gerentao
+            Case ERP_Auxiliar.ERPsIxtaTo.Gerentao
                 With MyCubMadPilha.MyRom.MyERPdef
                     txtERP_Item.Text = chrEsq(txtERP_Item.Text, .FieldCodItemSize, "0")
                 End With
-            Case ERP_Auxilair.ERPsIxtaTo.ERPratico
+            Case ERP_Auxiliar.ERPsIxtaTo.ERPratico
                 txtERP_Item.Text = chrEsq(txtERP_Item.Text, MyCubMadPilha.MyRom.MyERPdef.FieldCodItemSize, "").Trim
         End Select
 

@@ -79,10 +79,10 @@ Public Class frmConfigs
         ' Keys are built from the default instance's form, group and control names, so they must
         ' match the keys Configs_Salvar builds, e.g. section "frmConfigs_grpEmissor", key
         ' "txtEmissorNome". Renaming any of these controls orphans the stored value.
-        myEmissor.EmissorNome = Metodos.LerInfo(mdiMadeCubator.myAppDSD, My.Forms.frmConfigs.Name & "_" & My.Forms.frmConfigs.grpEmissor.Name, My.Forms.frmConfigs.txtEmissorNome.Name)
-        myEmissor.EmissorTelefone = Metodos.LerInfo(mdiMadeCubator.myAppDSD, My.Forms.frmConfigs.Name & "_" & My.Forms.frmConfigs.grpEmissor.Name, My.Forms.frmConfigs.txtEmissorTelefone.Name)
-        myEmissor.EmissorEMAIL = Metodos.LerInfo(mdiMadeCubator.myAppDSD, My.Forms.frmConfigs.Name & "_" & My.Forms.frmConfigs.grpEmissor.Name, My.Forms.frmConfigs.txtEmissorEMAIL.Name)
-        myEmissor.ERP_Gnt_CaminhoDB = Metodos.LerInfo(mdiMadeCubator.myAppDSD, My.Forms.frmConfigs.Name & "_" & My.Forms.frmConfigs.grpEmissor.Name, My.Forms.frmConfigs.txtERP_Gnt_CaminhoDB.Name)
+        myEmissor.EmissorNome = Metodos.LerInfo(mdiMadeCubator.myAppNome, My.Forms.frmConfigs.Name & "_" & My.Forms.frmConfigs.grpEmissor.Name, My.Forms.frmConfigs.txtEmissorNome.Name)
+        myEmissor.EmissorTelefone = Metodos.LerInfo(mdiMadeCubator.myAppNome, My.Forms.frmConfigs.Name & "_" & My.Forms.frmConfigs.grpEmissor.Name, My.Forms.frmConfigs.txtEmissorTelefone.Name)
+        myEmissor.EmissorEMAIL = Metodos.LerInfo(mdiMadeCubator.myAppNome, My.Forms.frmConfigs.Name & "_" & My.Forms.frmConfigs.grpEmissor.Name, My.Forms.frmConfigs.txtEmissorEMAIL.Name)
+        myEmissor.ERP_Gnt_CaminhoDB = Metodos.LerInfo(mdiMadeCubator.myAppNome, My.Forms.frmConfigs.Name & "_" & My.Forms.frmConfigs.grpEmissor.Name, My.Forms.frmConfigs.txtERP_Gnt_CaminhoDB.Name)
         Return myEmissor
     End Function
 
@@ -90,10 +90,10 @@ Public Class frmConfigs
         ' Trims first so the stored values carry no surrounding spaces.
         Me.FormatarCampos()
         ' Emissor:
-        Metodos.SalvarInfo(mdiMadeCubator.myAppDSD, Me.Name & "_" & Me.grpEmissor.Name, Me.txtEmissorNome.Name, Me.txtEmissorNome.Text)
-        Metodos.SalvarInfo(mdiMadeCubator.myAppDSD, Me.Name & "_" & Me.grpEmissor.Name, Me.txtEmissorTelefone.Name, Me.txtEmissorTelefone.Text)
-        Metodos.SalvarInfo(mdiMadeCubator.myAppDSD, Me.Name & "_" & Me.grpEmissor.Name, Me.txtEmissorEMAIL.Name, Me.txtEmissorEMAIL.Text)
-        Metodos.SalvarInfo(mdiMadeCubator.myAppDSD, Me.Name & "_" & Me.grpEmissor.Name, Me.txtERP_Gnt_CaminhoDB.Name, Me.txtERP_Gnt_CaminhoDB.Text)
+        Metodos.SalvarInfo(mdiMadeCubator.myAppNome, Me.Name & "_" & Me.grpEmissor.Name, Me.txtEmissorNome.Name, Me.txtEmissorNome.Text)
+        Metodos.SalvarInfo(mdiMadeCubator.myAppNome, Me.Name & "_" & Me.grpEmissor.Name, Me.txtEmissorTelefone.Name, Me.txtEmissorTelefone.Text)
+        Metodos.SalvarInfo(mdiMadeCubator.myAppNome, Me.Name & "_" & Me.grpEmissor.Name, Me.txtEmissorEMAIL.Name, Me.txtEmissorEMAIL.Text)
+        Metodos.SalvarInfo(mdiMadeCubator.myAppNome, Me.Name & "_" & Me.grpEmissor.Name, Me.txtERP_Gnt_CaminhoDB.Name, Me.txtERP_Gnt_CaminhoDB.Text)
     End Sub
 
     Private Sub btnERP_Gnt_CaminhoDB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnERP_Gnt_CaminhoDB.Click

@@ -51,13 +51,13 @@ Public Class frmRomaneio
     End Function
 
     Public Shared Function retMe(ByRef myMDIform As Form, ByVal meuEmissor As Emissor) As frmRomaneio
-        Dim fMypT As New frmRomaneio
+        Dim frmNovo As New frmRomaneio
         ' MeuEmissor must be set before Show, because Show raises Load, and Load's
         ' PrepararControles reads MeuEmissor.ERP_Gnt_CaminhoDB to fill the client and item combos.
-        fMypT.MyRom.MeuEmissor = meuEmissor
-        If Not myMDIform Is Nothing Then fMypT.MdiParent = myMDIform
-        fMypT.Show()
-        Return fMypT
+        frmNovo.MyRom.MeuEmissor = meuEmissor
+        If Not myMDIform Is Nothing Then frmNovo.MdiParent = myMDIform
+        frmNovo.Show()
+        Return frmNovo
     End Function
 
     Private Sub frmRomaneio_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -202,7 +202,7 @@ Public Class frmRomaneio
         Else
             With Me.cboERP_Cliente.Items
                 .Clear()
-                For Each el As ERP_Auxilair.ERP_Cliente In Me.MyRom.MyERPdef.MyListaClientes
+                For Each el As ERP_Auxiliar.ERP_Cliente In Me.MyRom.MyERPdef.MyListaClientes
                     .Add(el.Nome & " - " & el.ID)
                 Next
             End With
@@ -228,7 +228,7 @@ Public Class frmRomaneio
         Else
             With Me.cboENT_CodItem.Items
                 .Clear()
-                For Each el As ERP_Auxilair.ERP_Item In Me.MyRom.MyERPdef.MyListaItens
+                For Each el As ERP_Auxiliar.ERP_Item In Me.MyRom.MyERPdef.MyListaItens
                     .Add(el.Nome & " - " & el.ID)
                 Next
             End With 'Me.cboENT_CodItem.Items
@@ -255,7 +255,7 @@ Public Class frmRomaneio
         If Not cboERPclienteTEXT = String.Empty Then
             With Me.MyRom.MyERPdef
                 Select Case .TipoERP
-                    Case ERP_Auxilair.ERPsIxtaTo.Gerentao
+                    Case ERP_Auxiliar.ERPsIxtaTo.Gerentao
                         ' Items are built as "Nome - ID", so the code is taken as the last
                         ' FieldCodClienteSize characters. Example: with size 6, "CLIENTE A -
                         ' 000123" gives "000123". Item text shorter than that size makes Substring
@@ -263,7 +263,7 @@ Public Class frmRomaneio
                         strKey = cboERPclienteTEXT.Substring(cboERPclienteTEXT.Length - _
                                                         Me.MyRom.MyERPdef.FieldCodClienteSize,
                                                         Me.MyRom.MyERPdef.FieldCodClienteSize)
-                    Case ERP_Auxilair.ERPsIxtaTo.ERPratico
+                    Case ERP_Auxiliar.ERPsIxtaTo.ERPratico
 
                 End Select
             End With 'end Me.MyRom.MyERPdef
@@ -300,13 +300,13 @@ Public Class frmRomaneio
         If Not cboERPitemTEXT = String.Empty Then
             With Me.MyRom.MyERPdef
                 Select Case .TipoERP
-                    Case ERP_Auxilair.ERPsIxtaTo.Gerentao
+                    Case ERP_Auxiliar.ERPsIxtaTo.Gerentao
                         ' Same rule as for clients: with FieldCodItemSize 5, "TABUA - 00042" gives
                         ' "00042". Text shorter than the size makes Substring throw.
                         strKey = cboERPitemTEXT.Substring(cboERPitemTEXT.Length - _
                                                         Me.MyRom.MyERPdef.FieldCodItemSize,
                                                         Me.MyRom.MyERPdef.FieldCodItemSize)
-                    Case ERP_Auxilair.ERPsIxtaTo.ERPratico
+                    Case ERP_Auxiliar.ERPsIxtaTo.ERPratico
 
                 End Select
             End With 'end Me.MyRom.MyERPdef
@@ -331,13 +331,13 @@ Public Class frmRomaneio
                     " LastUpDate:" & MyRom.DateLastUpDate
         With Me.MyRom.MyERPdef
             Select Case .TipoERP
-                Case ERP_Auxilair.ERPsIxtaTo.Gerentao
+                Case ERP_Auxiliar.ERPsIxtaTo.Gerentao
                     ' SetCod compares this text with the trailing code of each combo item, so the
                     ' formatting here must give the code the same width as FieldCodClienteSize.
                     Me.txtERP_Cliente.Text = Metodos.chrEsq(Me.txtERP_Cliente.Text, Me.MyRom.MyERPdef.FieldCodClienteSize, "0").Trim
                     Me.txtENT_CodItem.Text = Metodos.chrEsq(Me.txtENT_CodItem.Text, Me.MyRom.MyERPdef.FieldCodItemSize, "0")
 
-                Case ERP_Auxilair.ERPsIxtaTo.ERPratico
+                Case ERP_Auxiliar.ERPsIxtaTo.ERPratico
                     Me.txtERP_Cliente.Text = Metodos.chrEsq(Me.txtERP_Cliente.Text, Me.MyRom.MyERPdef.FieldCodClienteSize, "").Trim
                     Me.txtENT_CodItem.Text = Metodos.chrEsq(Me.txtENT_CodItem.Text, Me.MyRom.MyERPdef.FieldCodItemSize, "")
 
@@ -430,7 +430,7 @@ Public Class frmRomaneio
 
     Private Function ValidarNovaPilha() As FunctionReg
         'Avaliar
-        Dim retFused As New FunctionReg
+        Dim retValidacao As New FunctionReg
 
         With Me
             ' A message is shown and focus moves to the first combo still on its header. A return
@@ -448,10 +448,10 @@ Public Class frmRomaneio
                 MessageBox.Show("Selecione a Grandeza de SAÍDA da VOLUME!")
                 .cboGrndzSAD_Volume.Focus()
             Else
-                retFused.MyReturn = FunctionReg.RETs.ErroInderteminado_ER0
+                retValidacao.MyReturn = FunctionReg.RETs.ErroInderteminado_ER0
             End If 'end If Me.cboGrndzENT_Esp.SelectedIndex = 0
         End With
-        Return retFused
+        Return retValidacao
     End Function 'end ValidarNovaPilha
 
     Private Sub CriarPilhaMadeira()

@@ -10,7 +10,7 @@ Public Class mdiMadeCubator
     ''' <summary>
     ''' Application name under which Metodos.SalvarInfo/LerInfo keep the settings.
     ''' </summary>
-    Public Shared myAppDSD As String = "MadeCubator"
+    Public Shared myAppNome As String = "MadeCubator"
 
     ''' <summary>
     ''' The manifest in front, or Nothing when no manifest is open.

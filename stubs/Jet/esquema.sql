@@ -1,4 +1,4 @@
--- Stand-in schema of the ERP's Access database (the tables and columns that 003's ERP_Auxilair
+-- Stand-in schema of the ERP's Access database (the tables and columns that 003's ERP_Auxiliar
 -- and 005's EJCmpVnd read, named as the NmCln_* enums of EJCmpVnd), for the Jet OLE DB stand-in
 -- (OleDb.vb beside this file). Make a database file with the sqlite3 shell, keeping the .mdb name
 -- the programs ask for:  sqlite3 erp.mdb < esquema.sql  (then the data: sqlite3 erp.mdb < dados.sql)

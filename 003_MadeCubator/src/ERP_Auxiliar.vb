@@ -1,8 +1,7 @@
 Imports Ixtato.Diversos.FunctionReg
 Imports System.Data.OleDb
-Imports Ixtato.Diversos.FileFolderExists
 
-Public Class ERP_Auxilair
+Public Class ERP_Auxiliar
     Public Enum enumOleDb_ODBC
         OleDB = 5
         ODBC = 6
@@ -25,28 +24,26 @@ Public Class ERP_Auxilair
     Public Property FieldCodItemSize As Integer
     Public Property SQLstring As String
 
-    Public Property MYdbEnginner As enumOleDb_ODBC
+    Public Property MyDbEngine As enumOleDb_ODBC
 
     Private _MyCNN As IDbConnection
     Private _MyCMM As IDbCommand
     Private _MyDRD As IDataReader
-    Private _MyDAP As IDbDataAdapter
-    Private _MyDTB As DataTable
 
     Public Sub New(pTipoERP As ERPsIxtaTo)
         TipoERP = pTipoERP
 
-        ' Only the two known ERPs set an engine. Any other value leaves MYdbEnginner at 0, which
+        ' Only the two known ERPs set an engine. Any other value leaves MyDbEngine at 0, which
         ' matches no case below, so loading fails with the "Não informado" message.
         Select Case TipoERP
             Case ERPsIxtaTo.Gerentao
-                MYdbEnginner = enumOleDb_ODBC.OleDB
+                MyDbEngine = enumOleDb_ODBC.OleDB
                 FieldCodCliente = enumFieldCod.zerosAEsquerda
                 FieldCodClienteSize = 8
                 FieldCodItem = enumFieldCod.zerosAEsquerda
                 FieldCodItemSize = 8
             Case ERPsIxtaTo.ERPratico
-                MYdbEnginner = enumOleDb_ODBC.ODBC
+                MyDbEngine = enumOleDb_ODBC.ODBC
                 FieldCodCliente = enumFieldCod.Numero
                 FieldCodClienteSize = 0
                 FieldCodItem = enumFieldCod.Numero
@@ -154,7 +151,7 @@ Public Class ERP_Auxilair
                     SQLstring = "Select Codigo,Nome From tblitem Order By Nome"
             End Select
 
-            Select Case MYdbEnginner
+            Select Case MyDbEngine
                 Case enumOleDb_ODBC.OleDB
                     If TipoERP = ERPsIxtaTo.Gerentao Then
                         ConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & sConnString_CaminhoDB & ";User Id=admin;Password=;"
@@ -188,8 +185,6 @@ Public Class ERP_Auxilair
             ' Errors are returned in MyComment instead of thrown, and MyReturn stays not
             ' successful.
             Ret.MyComment = ex.Message
-        Finally
-
         End Try
 
         Return Ret
