@@ -6,7 +6,7 @@ Imports System.IO
 ''' actions with blanks instead of failing.
 ''' </summary>
 Module MadeBack
-    Public enum Actions 
+    Public Enum Actions
         Zip
         ZipGnt
         UnZip
@@ -18,7 +18,7 @@ Module MadeBack
         ShowLog
         DeleteLog
         OpenLog
-    End enum
+    End Enum
     
     Public Const madeZipExt As String = ".Zip"
     
@@ -47,8 +47,8 @@ Module MadeBack
     ''' absent. ASCII encoding writes any non-ASCII character, such as an accented letter, as "?".
     ''' </summary>
     Private Sub ProduzirRastro(texto As String)
-        Dim NomeFAquivo As String = MyLogTXT()
-        Using sw As New StreamWriter(NomeFAquivo, True, System.Text.Encoding.ASCII)
+        Dim NomeArquivo As String = MyLogTXT()
+        Using sw As New StreamWriter(NomeArquivo, True, System.Text.Encoding.ASCII)
             sw.WriteLine(FormatDateTime(Now, DateFormat.GeneralDate) & " " & texto)
             sw.Flush()
             sw.Close()
@@ -215,13 +215,13 @@ Module MadeBack
                                 ShowHelp()
                             Else
                                 If ParamAcao = Actions.ShowLog.ToString().ToUpper Then
-                                    Dim lstDel As New List(Of String)
+                                    Dim lstFiltros As New List(Of String)
                                     ' Every argument after the action becomes a filter. With none,
                                     ' the whole log is printed.
                                     For i As Integer = 1 To My.Application.CommandLineArgs.Count - 1
-                                        lstDel.Add(retParam(i))
+                                        lstFiltros.Add(retParam(i))
                                     Next
-                                    MostrarRastro(lstDel)
+                                    MostrarRastro(lstFiltros)
                                 Else
                                     If ParamAcao = Actions.OpenLog.ToString().ToUpper Then
                                         RunCmd(MyLogTXT())
@@ -301,20 +301,20 @@ Module MadeBack
     Public Function retLst(listaValores As String) As List(Of String)
         Dim retvalor As New List(Of String)
         If listaValores.Length > 0 Then
-            Dim posAnteroir As Integer = 0
+            Dim posAnterior As Integer = 0
             Dim posAtual As Integer = 0
             For i As Integer = 1 To listaValores.Length + 1
-                posAtual = InStr(posAnteroir + 1, listaValores, ";")
+                posAtual = InStr(posAnterior + 1, listaValores, ";")
                 If posAtual = 0 Then
-                    If posAnteroir = 0 Then
+                    If posAnterior = 0 Then
                         retvalor.Add(listaValores)
                     Else
-                        retvalor.Add(Mid(listaValores, posAnteroir + 1, listaValores.Length - posAnteroir))
+                        retvalor.Add(Mid(listaValores, posAnterior + 1, listaValores.Length - posAnterior))
                     End If
                     Exit For
                 Else
-                    retvalor.Add(Mid(listaValores, posAnteroir + 1, posAtual - posAnteroir - 1))
-                    posAnteroir = posAtual
+                    retvalor.Add(Mid(listaValores, posAnterior + 1, posAtual - posAnterior - 1))
+                    posAnterior = posAtual
                 End If
             Next
         End If

@@ -13,7 +13,6 @@ Public Class MadeMail
         Dim destinos As String
         Dim destino As String
         Dim anexo As String
-        Dim Ok As Boolean = False
 
         destinos = String.Empty
         Dim Mensagem As MailMessage = Nothing
@@ -25,8 +24,6 @@ Public Class MadeMail
             If Dialogar Then
                 Console.WriteLine("Não há destinatários")
             End If
-        Else
-            Ok = True
         End If
 
         Try

@@ -9,20 +9,19 @@ Public Class MadeZip
     Public Shared Function UnZip(arquivoOrigem As String, arquivoDestino As String, Dialogar As Boolean) As Boolean
         Dim resp As Boolean = False
         If File.Exists(arquivoOrigem) Then
-            ' destinationfile reads the source and sourcefile writes the output; errors opening
-            ' either are outside the Try and reach the caller, the source closed.
-            Dim destinationfile As FileStream = New System.IO.FileStream(arquivoOrigem, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            Dim sourcefile As FileStream
+            ' Errors opening either stream are outside the Try and reach the caller, the source closed.
+            Dim origemStream As FileStream = New System.IO.FileStream(arquivoOrigem, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            Dim destinoStream As FileStream
             Try
-                sourcefile = New System.IO.FileStream(arquivoDestino, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                destinoStream = New System.IO.FileStream(arquivoDestino, System.IO.FileMode.Create, System.IO.FileAccess.Write)
             Catch
-                destinationfile.Close()
+                origemStream.Close()
                 Throw
             End Try
 
-            ' leaveOpen is True, so closing the gzip stream does not close destinationfile; the
+            ' leaveOpen is True, so closing the gzip stream does not close origemStream; the
             ' Finally closes both.
-            Dim decompressionStream As GZipStream = New GZipStream(destinationfile, CompressionMode.Decompress, True)
+            Dim decompressionStream As GZipStream = New GZipStream(origemStream, CompressionMode.Decompress, True)
             Try
                 Dim quantidade As Integer
                 ' The upper bound 4096 allocates 4097 bytes; each read uses only 4096 of them.
@@ -32,7 +31,7 @@ Public Class MadeZip
                     If quantidade = 0 Then
                         Exit Do
                     End If
-                    sourcefile.Write(buffer, 0, quantidade)
+                    destinoStream.Write(buffer, 0, quantidade)
                 Loop
                 resp = True
             Catch ex As Exception
@@ -40,9 +39,9 @@ Public Class MadeZip
                     MsgBox(ex.Message)
                 End If
             Finally
-                destinationfile.Close()
+                origemStream.Close()
                 decompressionStream.Close()
-                sourcefile.Close()
+                destinoStream.Close()
             End Try
         End If
         Return resp
@@ -58,23 +57,23 @@ Public Class MadeZip
             End If
 
             If Not File.Exists(arquivoDestino) Then
-                Dim destinationfile As FileStream = New System.IO.FileStream(arquivoOrigem, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                Dim sourcefile As FileStream
+                Dim origemStream As FileStream = New System.IO.FileStream(arquivoOrigem, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+                Dim destinoStream As FileStream
                 Try
-                    sourcefile = New System.IO.FileStream(arquivoDestino, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                    destinoStream = New System.IO.FileStream(arquivoDestino, System.IO.FileMode.Create, System.IO.FileAccess.Write)
                 Catch
                     ' The source is closed before the error reaches the caller.
-                    destinationfile.Close()
+                    origemStream.Close()
                     Throw
                 End Try
 
-                Dim compressionStream As GZipStream = New GZipStream(sourcefile, CompressionMode.Compress, True)
+                Dim compressionStream As GZipStream = New GZipStream(destinoStream, CompressionMode.Compress, True)
                 Try
                     Dim quantidade As Integer
                     Dim buffer As Byte() = New Byte(4096) {}
 
                     Do
-                        quantidade = destinationfile.Read(buffer, 0, 4096)
+                        quantidade = origemStream.Read(buffer, 0, 4096)
                         If quantidade = 0 Then
                             Exit Do
                         End If
@@ -87,11 +86,11 @@ Public Class MadeZip
                         Console.WriteLine(ex.Message)
                     End If
                 Finally
-                    destinationfile.Close()
-                    ' Must close before sourcefile so the gzip trailer is written while the file
+                    origemStream.Close()
+                    ' Must close before destinoStream so the gzip trailer is written while the file
                     ' is still open.
                     compressionStream.Close()
-                    sourcefile.Close()
+                    destinoStream.Close()
                 End Try
             End If
         End If
