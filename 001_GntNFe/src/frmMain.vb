@@ -1,7 +1,5 @@
 Imports System.IO
 Imports Ixtato
-Imports System.Security.AccessControl
-Imports Microsoft.Win32
 
 Public Class frmMain
 
@@ -81,22 +79,22 @@ Public Class frmMain
         '.\NFeIxtato.exe NFe_Gnt24CmpVnd 00000001 0000000003 C:\GntData\XML\XML.MDB C:\GntData\XML
 
         Dim strCodigoEmpresa As String = retCLP(GntParams.CodigoEmpresa)
-        Dim strCodigoVEnda As String = retCLP(GntParams.CodigoVenda)
+        Dim strCodigoVenda As String = retCLP(GntParams.CodigoVenda)
         Dim strCaminhoDB As String = retCLP(GntParams.CaminhoDB)
         Dim strCaminhoXSD As String = retCLP(GntParams.CaminhoXSD)
         Dim strCaminhoLogo As String = retCLP(GntParams.CaminhoLogo)
-        Dim strPromiscua As String = retCLP(GntParams.CaminhoPastaXMLs)
-        Dim bProcao As Boolean = False
+        Dim strCaminhoPastaXMLs As String = retCLP(GntParams.CaminhoPastaXMLs)
+        Dim bRetorno As Boolean = False
 
         'instanciar NFe Ixtato
 
-        myNFe = New Ixtato.RdiNFe.NFeIxtato(strCodigoEmpresa, strCodigoVEnda, strCaminhoDB)
+        myNFe = New Ixtato.RdiNFe.NFeIxtato(strCodigoEmpresa, strCodigoVenda, strCaminhoDB)
 
         With myNFe
 
             .strXsdPath = strCaminhoXSD
 
-            .Pasta_ME = strPromiscua
+            .Pasta_ME = strCaminhoPastaXMLs
 
             .strLogoPath = strCaminhoLogo
 
@@ -150,7 +148,7 @@ Public Class frmMain
 
         End If
 
-        Return bProcao
+        Return bRetorno
     End Function
 
     ''' <summary>
@@ -212,17 +210,17 @@ Public Class frmMain
         If bUsarParametrosCompilados Then
             ' Parametros Compilados
             Select Case indice
-                Case 1
+                Case GntParams.CodigoEmpresa
                     sclp = "00000001"
-                Case 2
+                Case GntParams.CodigoVenda
                     sclp = "0000000003"
-                Case 3
+                Case GntParams.CaminhoDB
                     sclp = "D:\Temp\Made_NFe.mdb"
-                Case 4
+                Case GntParams.CaminhoXSD
                     sclp = "D:\Projetos\NFe\RDI\Open_NFe\XSD\nfe_v3.10.xsd"
-                Case 5
+                Case GntParams.CaminhoLogo
                     sclp = "D:\Documents\Pictures\Logo 540x540.png"
-                Case 6 ' Prom (Pasta_ME)
+                Case GntParams.CaminhoPastaXMLs ' Pasta_ME
                     sclp = "D:\Temp"
             End Select
 
