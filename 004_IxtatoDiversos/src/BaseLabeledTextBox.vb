@@ -11,64 +11,63 @@ Imports Wk = System.Web.UI.WebControls
 <Serializable()> Public Class BaseLabeledTextBox
     Implements IDisposable
 
-    Private _Name As String = ""
     Private _Tag As String = ""
     Private _meuTipo As Metodos.TipoDado
-    Private _AVDQV As Boolean = True
-    Private _ChCs As CharacterCasing
-    Private _TD As Boolean = False
-    Private _DNI As Double = 0
-    Private _DNS As Double = 0
-    Private _Decs As Integer = 0
-    Private _NMC As String = ""
+    Private _assumirValorDefault As Boolean = True
+    Private _charCasing As CharacterCasing
+    Private _temDominio As Boolean = False
+    Private _dominioInferior As Double = 0
+    Private _dominioSuperior As Double = 0
+    Private _decimais As Integer = 0
+    Private _nomeMeuCampo As String = ""
 
     Public Sub New(ByVal tipoCampo As Metodos.TipoDado, ByVal defaultQuandoVazio As Boolean)
         _meuTipo = tipoCampo
-        _AVDQV = defaultQuandoVazio
+        _assumirValorDefault = defaultQuandoVazio
     End Sub
 
     Public Property TemDominio() As Boolean
         Get
-            Return _TD
+            Return _temDominio
         End Get
         Set(value As Boolean)
-            _TD = value
+            _temDominio = value
         End Set
     End Property
 
     Public Property DominioNumericoInferior() As Double
         Get
-            Return _DNI
+            Return _dominioInferior
         End Get
         Set(value As Double)
             ' Setting either bound also turns on TemDominio, so the other bound takes part in the
             ' range check at 0 unless it is set too.
             TemDominio = True
-            _DNI = value
+            _dominioInferior = value
         End Set
     End Property
     Public Property DominioNumericoSuperior() As Double
         Get
-            Return _DNS
+            Return _dominioSuperior
         End Get
         Set(value As Double)
             TemDominio = True
-            _DNS = value
+            _dominioSuperior = value
         End Set
     End Property
 
     Public Property AssumirValorDefaultQuandoVazio() As Boolean
         Get
-            Return _AVDQV
+            Return _assumirValorDefault
         End Get
         Set(value As Boolean)
-            _AVDQV = value
+            _assumirValorDefault = value
         End Set
     End Property
 
     Public Property DecimaisNumericas() As Integer
         Get
-            Return _Decs
+            Return _decimais
         End Get
         Set(value As Integer)
             ' Decimals are accepted only for Numerico, Moeda and Objeto; any other type throws,
@@ -77,7 +76,7 @@ Imports Wk = System.Web.UI.WebControls
                 If value < 0 Then
                     Throw New Exception("Valor " & value.ToString & " inválida para decimais de coluna numérica")
                 End If
-                _Decs = value
+                _decimais = value
             Else
                 Throw New Exception("Somente colunas numérias podem ter decimais")
             End If
@@ -85,10 +84,10 @@ Imports Wk = System.Web.UI.WebControls
     End Property
     Public Property NomeMeuCampo() As String
         Get
-            Return _NMC
+            Return _nomeMeuCampo
         End Get
         Set(value As String)
-            _NMC = value
+            _nomeMeuCampo = value
         End Set
     End Property
 
@@ -181,10 +180,10 @@ Imports Wk = System.Web.UI.WebControls
 
     Public Property CharCasing() As CharacterCasing
         Get
-            Return _ChCs
+            Return _charCasing
         End Get
         Set(ByVal value As CharacterCasing)
-            _ChCs = value
+            _charCasing = value
         End Set
     End Property
     ''' <summary>

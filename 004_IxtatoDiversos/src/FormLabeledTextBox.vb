@@ -83,7 +83,7 @@
   ''' Layout runs again on Load. The Tem* getters read Control.Visible, which reads False while any
   ''' ancestor is hidden, so an earlier layout can leave pieces unplaced.
   ''' </summary>
-  Private Sub IxtatoLabeledTextBox_Load(sender As Object, e As EventArgs) Handles Me.Load
+  Private Sub FormLabeledTextBox_Load(sender As Object, e As EventArgs) Handles Me.Load
     VisibilidadeControles()
   End Sub
   ''' <summary>
@@ -114,7 +114,7 @@
 
 #Region " Disposição X Dimenção "
   Dim _Aparentado As Boolean = False
-  Dim _PngT As Boolean = False
+  Dim _processandoTecla As Boolean = False
   ''' <summary>
   ''' Values start at 1. A value of 0 matches no layout, so nothing is moved and DimensionarMe
   ''' shrinks the control to 2 x 2.
@@ -479,9 +479,9 @@
     Set(value As disposicao)
       ' The old value is read before assignment so that the layout is redone only on a real
       ' change.
-      Dim OValor As disposicao = MinhaDisposicao
+      Dim valorAnterior As disposicao = MinhaDisposicao
       _disp = value
-      If Not value = OValor Then
+      If Not value = valorAnterior Then
         Me.PosicionarControles(Left, Top)
       End If
     End Set
@@ -515,10 +515,10 @@
 #Region " Trata Teclado "
   Protected Property ProcessandoTecla As Boolean
     Get
-      Return _PngT
+      Return _processandoTecla
     End Get
     Set(value As Boolean)
-      _PngT = value
+      _processandoTecla = value
     End Set
   End Property
 
@@ -702,14 +702,14 @@
   ''' Every property below delegates to this object. Replacing it through MeuCampoBase carries over
   ''' nothing from the old one.
   ''' </summary>
-  Private WithEvents _CB As New BaseLabeledTextBox(Metodos.TipoDado.Texto, False)
+  Private WithEvents _campoBase As New BaseLabeledTextBox(Metodos.TipoDado.Texto, False)
 
   Public Property MeuCampoBase As BaseLabeledTextBox
     Get
-      Return _CB
+      Return _campoBase
     End Get
     Set(value As BaseLabeledTextBox)
-      _CB = value
+      _campoBase = value
     End Set
   End Property
 

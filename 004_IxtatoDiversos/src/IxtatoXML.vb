@@ -25,7 +25,7 @@ Public Class IxtatoXML
     End Function
 
     Public Shared Function NodeSave(caminhoArqXML As String, NodeName As String, NodeValue As String) As Boolean
-        Return (XmlNoRaizLerSalvar(Acoes.Salvar, caminhoArqXML, NodeName, NodeValue) = String.Empty) = False
+        Return XmlNoRaizLerSalvar(Acoes.Salvar, caminhoArqXML, NodeName, NodeValue) <> String.Empty
     End Function
     ''' <summary>
     ''' Returns an empty string when the file cannot be loaded or the element is missing.

@@ -23,7 +23,7 @@ Public Class MadeMail
     ''' <summary>
     ''' Returns Nothing when the file does not exist.
     ''' </summary>
-    Public Shared Function StringPath_to_Attechment(ByVal caminhoAnexo As String) As Attachment
+    Public Shared Function StringPath_to_Attachment(ByVal caminhoAnexo As String) As Attachment
         Dim ret As Attachment = Nothing
         If File.Exists(caminhoAnexo) Then
             ret = New Attachment(caminhoAnexo)
@@ -52,7 +52,6 @@ Public Class MadeMail
                                         ByVal Dialogar As Boolean, _
                                         ByVal destinatarios As List(Of String), ByVal anexos As List(Of Attachment)) As Boolean
         Dim funcSucess As Boolean = False
-        Dim destinatarioValido As Boolean = False
 
         Dim exibeNosDestinatarios As String = String.Empty
 
@@ -63,8 +62,6 @@ Public Class MadeMail
         ' function returns False.
         If destinatarios.Count = 0 Then
             If Dialogar Then Console.WriteLine("Não há destinatários")
-        Else
-            destinatarioValido = True
         End If
 
         ' Every failure is caught here, including bad addresses and server errors. The caller sees
@@ -92,7 +89,7 @@ Public Class MadeMail
 
             Dim itemAnexo As Attachment
             For Each itemAnexo In anexos
-                ' Nothing entries are skipped, as StringPath_to_Attechment can return them.
+                ' Nothing entries are skipped, as StringPath_to_Attachment can return them.
                 If Not IsNothing(itemAnexo) Then
                     msg.Attachments.Add(itemAnexo)
                 End If

@@ -568,12 +568,12 @@ Imports System.Data
         Dim tmp As String
 
         valorDataHora = valorDataHora.Trim
-        Dim posEspacename As Short = InStr(1, valorDataHora, " ")
+        Dim posEspaco As Short = InStr(1, valorDataHora, " ")
         dt = valorDataHora
         tm = String.Empty
-        If posEspacename > 0 Then
-            dt = Left(valorDataHora, posEspacename - 1)
-            tm = Mid(valorDataHora, posEspacename + 1)
+        If posEspaco > 0 Then
+            dt = Left(valorDataHora, posEspaco - 1)
+            tm = Mid(valorDataHora, posEspaco + 1)
         Else
             If SubstituirHoraVaziaPorMeianoite Then tm = " 23:59:59"
             tm = MontarTempo(tm, SubstituirDataVazioPorHoje, SubstituirDataVazioPorHoje, TipoDado.Hora)
@@ -679,32 +679,29 @@ Imports System.Data
     End Function
 
     Public Shared Function RemoverCharLaterais(valorEntrada As String, CharRemoveLeft As String, CharRemoveRight As String) As String
-        Dim tmp As String = valorEntrada
-        Dim tmp2 As String = valorEntrada
+        Dim retorno As String = valorEntrada
         If CharRemoveLeft <> String.Empty Then
-            For i As Int16 = 0 To tmp2.Length - 1
-                If tmp2(i).ToString <> CharRemoveLeft Then
-                    tmp2 = Mid(tmp2, i + 1)
+            For i As Int16 = 0 To retorno.Length - 1
+                If retorno(i).ToString <> CharRemoveLeft Then
+                    retorno = Mid(retorno, i + 1)
                     Exit For
-                ElseIf i = tmp2.Length - 1 Then
-                    tmp2 = String.Empty
+                ElseIf i = retorno.Length - 1 Then
+                    retorno = String.Empty
                 End If
             Next
         End If
         If CharRemoveRight <> String.Empty Then
-            For i As Int16 = tmp2.Length - 1 To 0 Step -1
-                If tmp2(i).ToString <> CharRemoveRight Then
-                    tmp2 = Left(tmp2, i + 1)
+            For i As Int16 = retorno.Length - 1 To 0 Step -1
+                If retorno(i).ToString <> CharRemoveRight Then
+                    retorno = Left(retorno, i + 1)
                     Exit For
                 ElseIf i = 0 Then
-                    tmp2 = String.Empty
+                    retorno = String.Empty
                 End If
             Next
         End If
 
-        tmp = tmp2
-
-        Return tmp
+        Return retorno
     End Function
 
     Public Shared Function FormatInt(ByVal valorFormatar As String) As String

@@ -14,7 +14,6 @@ Imports System.Web.UI.WebControls
 
         _lblValor = New LinkButton
         _txtValor = New TextBox
-        _AVDQV = valorDefaultQuandoVazio
         m_Rotulo = rotulo
         With lblValor
             .Font.Name = "Courier New"
@@ -33,7 +32,6 @@ Imports System.Web.UI.WebControls
             ' The box uses the caption's monospaced font, so their character widths match.
             .Font.Name = lblValor.Font.Name
         End With
-        _meuTipo = tipoCampo
 
         If mostrarComboBox Then
             ' This must run before Aparentar at the end of the constructor. Aparentar adds the
@@ -168,7 +166,6 @@ Imports System.Web.UI.WebControls
     'Propriedades para as caixas de texto
     Public Const sBr As String = "</br>"
     Dim _Name As String = ""
-    Dim _Tag As String = ""
     Protected WithEvents _lblValor As LinkButton
     Protected WithEvents _lblQuebra As Label
     Protected WithEvents _txtValor As TextBox
@@ -176,26 +173,20 @@ Imports System.Web.UI.WebControls
     Protected WithEvents _ddlValor As DropDownList
     Dim _disp As Disposicao
     Dim _Aparentado As Boolean = False
-    Dim _meuTipo As Metodos.TipoDado
-    Dim _AVDQV As Boolean = True
-    Dim _TD As Boolean
-    Dim _DNI As Double = 0
-    Dim _DNS As Double = 0
-    Dim _Decs As Integer = 0
     Dim m_Rotulo As String
     Protected WithEvents btnInserirArquivo As Button
     Protected WithEvents btnExcluirArquivo As Button
     Protected WithEvents btnVisualizarArquivo As Button
-    Dim _PngT As Boolean = False
+    Dim _processandoTecla As Boolean = False
     Private Const excp_AindaNaoAparentado As String = "Objeto ainda não aparentado a algum objeto Conteiner"
 #End Region
 
     Protected Property ProcessandoTecla() As Boolean
         Get
-            Return _PngT
+            Return _processandoTecla
         End Get
         Set(ByVal value As Boolean)
-            _PngT = value
+            _processandoTecla = value
         End Set
     End Property
     Public Enum Disposicao
