@@ -41,7 +41,7 @@ Public Class HtmlDocument
     ''' </summary>
     Public Function GravarArquivo() As Boolean
         Try
-            Dim pagina As String = "<html><head>" & HtmlElement.Incluir(HtmlElement.RetornarMicrosoft1252()) & "</head><body>" & HtmlElement.htmlCrLf() & _Corpo.ToString & "</body></html>"
+            Dim pagina As String = "<html><head>" & HtmlElement.Incluir(HtmlElement.RetornarCharSet()) & "</head><body>" & HtmlElement.htmlCrLf() & _Corpo.ToString & "</body></html>"
             IO.File.WriteAllText(_Caminho, pagina, System.Text.Encoding.UTF8)
             Return True
         Catch ex As Exception

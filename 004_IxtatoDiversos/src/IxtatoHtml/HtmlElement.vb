@@ -41,7 +41,7 @@ Public Class HtmlElement
     ''' <summary>
     ''' Makes the CharSet element, which Incluir renders with HtmlMetaCharSet as the utf-8 meta tag.
     ''' </summary>
-    Public Overloads Shared Function RetornarMicrosoft1252() As HtmlElement
+    Public Overloads Shared Function RetornarCharSet() As HtmlElement
         Return New HtmlElement(TypeElement.CharSet, String.Empty, False, Nothing)
     End Function
     Public Overloads Shared Function RetornarElementoTexto(ByVal meuTexto As String) As HtmlElement
@@ -132,11 +132,7 @@ Public Class HtmlElement
     ''' </summary>
     Public Property MeuValor() As String
         Get
-            Dim temp As String
-            temp = _Valor
-            temp = temp.Replace(" ", htmlEspaco)
-            temp = convEncode(temp)
-            Return temp
+            Return convEncode(_Valor.Replace(" ", htmlEspaco))
         End Get
         Set(ByVal value As String)
             _Valor = value
